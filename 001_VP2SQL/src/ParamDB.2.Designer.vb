@@ -15,6 +15,7 @@ Partial Class ParamDB
     End Sub
 
     'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
 
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
@@ -236,4 +237,24 @@ Partial Class ParamDB
         Me.ResumeLayout(False)
 
     End Sub
+    Friend WithEvents DataBaseParam As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents driver As System.Windows.Forms.ListBox
+    Public WithEvents _Label2_0 As System.Windows.Forms.Label
+    Public WithEvents _Label1_0 As System.Windows.Forms.Label
+    Public WithEvents _Label1_1 As System.Windows.Forms.Label
+    Public WithEvents _Label2_1 As System.Windows.Forms.Label
+    Public WithEvents host As System.Windows.Forms.TextBox
+    Public WithEvents Port As System.Windows.Forms.TextBox
+    Public WithEvents database As System.Windows.Forms.TextBox
+    Public WithEvents user As System.Windows.Forms.TextBox
+    Public WithEvents _Label2_2 As System.Windows.Forms.Label
+    Public WithEvents pw As System.Windows.Forms.TextBox
+    Public WithEvents table As System.Windows.Forms.TextBox
+    Friend WithEvents OK As System.Windows.Forms.Button
+    Friend WithEvents Annule As System.Windows.Forms.Button
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents Srv As System.Windows.Forms.Panel
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
 End Class

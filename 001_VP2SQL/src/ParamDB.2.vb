@@ -159,7 +159,7 @@ Public Class ParamDB
         If DB.Db.Connexion_DB() Then
             ' Only an open connection counts as a success, and it is closed again right after the
             ' test.
-            If DB.Db.db.State = ConnectionState.Open Then
+            If DB.Db._connection.State = ConnectionState.Open Then
                 Test_Connection = True
                 DB.Db.DéConnexion_DB()
             End If

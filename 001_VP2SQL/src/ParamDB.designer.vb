@@ -15,7 +15,6 @@ Partial Class ParamDB
     End Sub
 
     'Requise par le Concepteur Windows Form
-    Private components As System.ComponentModel.IContainer
 
     'REMARQUE : la procédure suivante est requise par le Concepteur Windows Form
     'Elle peut être modifiée à l'aide du Concepteur Windows Form.  
@@ -384,30 +383,10 @@ Partial Class ParamDB
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents DataBaseParam As System.Windows.Forms.GroupBox
-    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
-    Friend WithEvents driver As System.Windows.Forms.ListBox
-    Public WithEvents _Label2_0 As System.Windows.Forms.Label
-    Public WithEvents _Label1_0 As System.Windows.Forms.Label
-    Public WithEvents _Label1_1 As System.Windows.Forms.Label
-    Public WithEvents _Label2_1 As System.Windows.Forms.Label
-    Public WithEvents host As System.Windows.Forms.TextBox
-    Public WithEvents Port As System.Windows.Forms.TextBox
-    Public WithEvents database As System.Windows.Forms.TextBox
-    Public WithEvents user As System.Windows.Forms.TextBox
-    Public WithEvents _Label2_2 As System.Windows.Forms.Label
-    Public WithEvents pw As System.Windows.Forms.TextBox
-    Public WithEvents table As System.Windows.Forms.TextBox
-    Friend WithEvents OK As System.Windows.Forms.Button
-    Friend WithEvents Annule As System.Windows.Forms.Button
-    Friend WithEvents Button1 As System.Windows.Forms.Button
     Friend WithEvents Quitte As System.Windows.Forms.Button
     Friend WithEvents RadioButton2 As System.Windows.Forms.RadioButton
     Friend WithEvents RadioButton1 As System.Windows.Forms.RadioButton
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents ListDSN As System.Windows.Forms.ComboBox
     Friend WithEvents NomSource As System.Windows.Forms.Panel
-    Friend WithEvents Srv As System.Windows.Forms.Panel
-    Public WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
 End Class

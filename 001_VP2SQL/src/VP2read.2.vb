@@ -948,7 +948,7 @@ Public Class VP2read
     End Sub
     Private Shared Sub Affiche_Data()
         With DB.Db.Old_datarecord
-            formexe.ABaro.Text = DB.Db.VN(.sealevelpressure).ToString
+            formexe.ABaro.Text = DB.Db.FormatOneDecimal(.sealevelpressure).ToString
             formexe.AGust.Text = .hiWindSpeed.ToString
             formexe.AWind.Text = .windSpeed.ToString
             formexe.ADir.Text = .windDirection.ToString
@@ -966,7 +966,7 @@ Public Class VP2read
     End Sub
     Private Shared Sub MaJ_textB()
         formexe.VPLastDBTS.Text = DB.Db.LastDBTstamp.ToString
-        formexe.VPLastDBRecTZ.Text = DB.Db.Ts2DatTZ(DB.Db.LastDBTstamp).ToString
+        formexe.VPLastDBRecTZ.Text = DB.Db.TimestampToLocalDate(DB.Db.LastDBTstamp).ToString
         Application.DoEvents()
     End Sub
 

@@ -39,24 +39,24 @@ Public Class formexe
         End Try
         Try
             s = LineInput(1)
-            Db.I_RepIni = LineInput(1)
+            DB.Db.I_RepIni = LineInput(1)
             I_auto = LineInput(1)
-            Db.Altitude = LineInput(1)
+            DB.Db.Altitude = LineInput(1)
             I_WL = LineInput(1)
-            Db.I_Out = LineInput(1)
-            Db.TriggerHeat = LineInput(1)
-            Db.TriggerCool = LineInput(1)
+            DB.Db.I_Out = LineInput(1)
+            DB.Db.TriggerHeat = LineInput(1)
+            DB.Db.TriggerCool = LineInput(1)
             I_UTC = LineInput(1)
             FileClose(1)
         Catch e As Exception
             ' A read failure keeps every value read before it and only resets the thresholds to 20
             ' and 25.
-            Db.TriggerHeat = 20
-            Db.TriggerCool = 25
+            DB.Db.TriggerHeat = 20
+            DB.Db.TriggerCool = 25
             FileClose(1)
         End Try
-        VPRepert.Text = Db.I_RepIni
-        Altitude.Text = CStr(Db.Altitude)
+        VPRepert.Text = DB.Db.I_RepIni
+        Altitude.Text = CStr(DB.Db.Altitude)
         ' In WL mode this replaces the thresholds just read with F2C(65).
         WLLoad(I_WL)
         WL.Checked = I_WL
@@ -95,20 +95,20 @@ Public Class formexe
     Private Sub Charge()
         ' Loading starts only when a data folder and an altitude are set; otherwise a message is
         ' shown and nothing changes.
-        If Db.I_RepIni = "" Then
+        If DB.Db.I_RepIni = "" Then
             Dim rep As MsgBoxResult = MsgBox(trad_2, vbCritical, trad_err)
         ElseIf Altitude.Text = "" Then
             Dim rep As MsgBoxResult = MsgBox(trad_3, vbCritical, trad_err)
         Else
-            Db.Altitude = CSng(Altitude.Text)
+            DB.Db.Altitude = CSng(Altitude.Text)
             ' Thresholds come from the spin boxes, not from the values Lit_Ini read. In WL mode
             ' both boxes hold F2C(65).
-            Db.TriggerHeat = Convert.ToSingle(Heating.Value)
-            Db.TriggerCool = Convert.ToSingle(Cooling.Value)
+            DB.Db.TriggerHeat = Convert.ToSingle(Heating.Value)
+            DB.Db.TriggerCool = Convert.ToSingle(Cooling.Value)
             Sauve_ini()
             Running = IsRunning(True)
             StatusLed.Image = My.Resources.led_vert
-            Db.TestTS1()
+            DB.Db.TestTS1()
             ' Timer2 is stopped around the immediate search so no tick runs during it. Restarting
             ' afterwards puts the next poll a full interval later.
             Timer2.Enabled = False
@@ -124,13 +124,13 @@ Public Class formexe
         VPFichier.Text = VP2read.LastNomFich                                    'MAJ affichage
     End Sub
     Private Sub MaJ_textB()
-        VPLastDBTS.Text = Db.LastDBTstamp.ToString
-        VPLastDBRecTZ.Text = Db.Ts2DatTZ(Db.LastDBTstamp).ToString              ' dernier enregisrement dans la base
+        VPLastDBTS.Text = DB.Db.LastDBTstamp.ToString
+        VPLastDBRecTZ.Text = DB.Db.TimestampToLocalDate(DB.Db.LastDBTstamp).ToString              ' dernier enregisrement dans la base
         Application.DoEvents()
     End Sub
 
     ''' <summary>
-    ''' Copies the form state into I_UTC, I_auto, I_WL and Db.Altitude before writing, so the file
+    ''' Copies the form state into I_UTC, I_auto, I_WL and DB.Db.Altitude before writing, so the file
     ''' reflects the form. Altitude.Text must hold a number or CSng throws.
     ''' </summary>
     Public Sub Sauve_ini()
@@ -145,25 +145,25 @@ Public Class formexe
             I_auto = False
         End If
         I_WL = WL.Checked
-        Db.Altitude = CSng(Altitude.Text)
+        DB.Db.Altitude = CSng(Altitude.Text)
         Try
             FileOpen(1, METEO_INI, OpenMode.Output)
         Catch e As Exception
             FileClose(1)
             Dim rep As MsgBoxResult = MsgBox(trad_4 + vbCr + e.ToString, vbCritical, trad_err)
-            Db.Log(trad_4 + vbCr + e.ToString)
+            DB.Db.Log(trad_4 + vbCr + e.ToString)
             Quitte_prog()
         End Try
 
         ' Line order must match Lit_Ini.
         PrintLine(1, I_VERSION)
-        PrintLine(1, Db.I_RepIni)
+        PrintLine(1, DB.Db.I_RepIni)
         PrintLine(1, I_auto)
-        PrintLine(1, Db.Altitude)
+        PrintLine(1, DB.Db.Altitude)
         PrintLine(1, I_WL)
-        PrintLine(1, Db.I_Out)
-        PrintLine(1, Db.TriggerHeat)
-        PrintLine(1, Db.TriggerCool)
+        PrintLine(1, DB.Db.I_Out)
+        PrintLine(1, DB.Db.TriggerHeat)
+        PrintLine(1, DB.Db.TriggerCool)
         PrintLine(1, I_UTC)
         FileClose(1)
     End Sub
@@ -185,14 +185,14 @@ Public Class formexe
         End Try
         Try
             s = LineInput(1)
-            Db.I_host = LineInput(1)
-            Db.I_port = LineInput(1)
-            Db.I_drv = LineInput(1)
-            Db.I_user = LineInput(1)
-            Db.I_pw = LineInput(1)
-            Db.I_db = LineInput(1)
-            Db.I_table = LineInput(1)
-            Db.I_type_acces = LineInput(1)
+            DB.Db.I_host = LineInput(1)
+            DB.Db.I_port = LineInput(1)
+            DB.Db.I_drv = LineInput(1)
+            DB.Db.I_user = LineInput(1)
+            DB.Db.I_pw = LineInput(1)
+            DB.Db.I_db = LineInput(1)
+            DB.Db.I_table = LineInput(1)
+            DB.Db.I_type_acces = LineInput(1)
             I_lang = LineInput(1)
         Catch e As Exception
         End Try
@@ -217,7 +217,7 @@ Public Class formexe
     Private Sub Formexe_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 
         Dim m As Boolean
-        Db.I_Out = False                                                         '16/04/2017
+        DB.Db.I_Out = False                                                         '16/04/2017
         ChargeTSSaving()                                                         'charge les TS sauvegardés
         m = True                                                                 '16/04/2017 False ->  True
         pluie1 = True                                                            '10/05/2017
@@ -226,13 +226,13 @@ Public Class formexe
         Try
             Lit_Ini()                                                            'lit le INI
             Lit_DB()
-            Db.HS = False
+            DB.Db.HS = False
             Try
                 ' My.Application.Deployment throws when the application was not installed through
                 ' ClickOnce. The Catch then logs the banner without a version.
-                Db.Log("Version : " & My.Application.Deployment.CurrentVersion.ToString & "-----------------------------------------" & vbCrLf & trad_5 & Now & vbCrLf & "-----------------------------------------")
+                DB.Db.Log("Version : " & My.Application.Deployment.CurrentVersion.ToString & "-----------------------------------------" & vbCrLf & trad_5 & Now & vbCrLf & "-----------------------------------------")
             Catch egx As Exception
-                Db.Log("-----------------------------------------" & vbCrLf & trad_5 & Now & vbCrLf & "-----------------------------------------")
+                DB.Db.Log("-----------------------------------------" & vbCrLf & trad_5 & Now & vbCrLf & "-----------------------------------------")
             End Try
             contextMenu1 = New System.Windows.Forms.ContextMenu()
             MenuItem1 = New System.Windows.Forms.MenuItem()
@@ -252,9 +252,9 @@ Public Class formexe
             StatusLed.Image = My.Resources.led_orange
             ' The handler is attached before the automatic Charge, so an event raised during the
             ' first load is handled.
-            AddHandler Db.MySpecialEvent, AddressOf MySpecialEventHandler
+            AddHandler DB.Db.MySpecialEvent, AddressOf MySpecialEventHandler
             ' Automatic start needs a data folder as well as the auto flag.
-            If I_auto And Not Db.I_RepIni = "" Then
+            If I_auto And Not DB.Db.I_RepIni = "" Then
                 Charge()
                 Me.WindowState = FormWindowState.Minimized
             End If
@@ -287,9 +287,9 @@ Public Class formexe
     ''' </summary>
     Public Sub Quitte_prog()
         Try
-            Db.I_Out = True                                                         '16/04/2017     deplacé au tout debut 
-            Shell_NotifyIcon(NIM_DELETE, IconeT)
-            Db.DéConnexion_DB()
+            DB.Db.I_Out = True                                                         '16/04/2017     deplacé au tout debut 
+            Shell_NotifyIcon(SUPPRIME, IconeT)
+            DB.Db.DéConnexion_DB()
             Sauve_ini()
         Catch ex As Exception
         End Try
@@ -299,7 +299,7 @@ Public Class formexe
         FolderBrowserDialog1.Description = trad_9
         If FolderBrowserDialog1.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             VPRepert.Text = FolderBrowserDialog1.SelectedPath.ToString
-            Db.I_RepIni = VPRepert.Text
+            DB.Db.I_RepIni = VPRepert.Text
         End If
     End Sub
     Public Sub Formexe_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
@@ -307,9 +307,9 @@ Public Class formexe
         ' block then ends the process for every close reason.
         If e.CloseReason = CloseReason.UserClosing Then
             Try
-                Db.Log("Version : " & My.Application.Deployment.CurrentVersion.ToString & "-----------------------------------------" & vbCrLf & trad_10 & Now & vbCrLf & "-----------------------------------------")
+                DB.Db.Log("Version : " & My.Application.Deployment.CurrentVersion.ToString & "-----------------------------------------" & vbCrLf & trad_10 & Now & vbCrLf & "-----------------------------------------")
             Catch egx As Exception
-                Db.Log("-----------------------------------------" & vbCrLf & trad_10 & Now & vbCrLf & "-----------------------------------------")
+                DB.Db.Log("-----------------------------------------" & vbCrLf & trad_10 & Now & vbCrLf & "-----------------------------------------")
             End Try
             e.Cancel = True
             Me.Visible = False
@@ -376,11 +376,11 @@ Public Class formexe
     End Sub
 
     Private Sub DémarrerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DémarrerToolStripMenuItem.Click
-        Db.Log(" " & vbCrLf & trad_11 & Now.ToString + vbCrLf + "Logs..... " + vbCrLf)
+        DB.Db.Log(" " & vbCrLf & trad_11 & Now.ToString + vbCrLf + "Logs..... " + vbCrLf)
 
-        Db.Altitude = CSng(Altitude.Text)
-        Db.TriggerHeat = Convert.ToSingle(Heating.Value)
-        Db.TriggerCool = Convert.ToSingle(Cooling.Value)
+        DB.Db.Altitude = CSng(Altitude.Text)
+        DB.Db.TriggerHeat = Convert.ToSingle(Heating.Value)
+        DB.Db.TriggerCool = Convert.ToSingle(Cooling.Value)
         Sauve_ini()
         Running = IsRunning(True)
         Charge()
@@ -398,7 +398,7 @@ Public Class formexe
     ''' opened.
     ''' </summary>
     Public Function Arret() As Boolean
-        Db.Log(" " & vbCrLf & trad_12 & "    " + Db.LastDBRecdate + " " + Now.ToString + vbCrLf + "Logs..... " + vbCrLf)
+        DB.Db.Log(" " & vbCrLf & trad_12 & "    " + DB.Db.LastDBRecdate + " " + Now.ToString + vbCrLf + "Logs..... " + vbCrLf)
         Timer2.Stop()
         Timer2.Enabled = False
         Try
@@ -474,10 +474,10 @@ Public Class formexe
             GroupBox3.Enabled = False
             Heating.Enabled = False
             Cooling.Enabled = False
-            Cooling.Value = Db.F2C(65)                                          '19°
-            Heating.Value = Db.F2C(65)                                          '19°
-            Db.TriggerHeat = Db.F2C(65)
-            Db.TriggerCool = Db.F2C(65)
+            Cooling.Value = DB.Db.F2C(65)                                          '19°
+            Heating.Value = DB.Db.F2C(65)                                          '19°
+            DB.Db.TriggerHeat = DB.Db.F2C(65)
+            DB.Db.TriggerCool = DB.Db.F2C(65)
         Else
             GroupBox3.Enabled = True
             Heating.Enabled = True
@@ -491,16 +491,16 @@ Public Class formexe
 
     Private Sub Cooling_ValueChanged(sender As Object, e As EventArgs) Handles Cooling.ValueChanged
         ' In WL mode the thresholds stay at the values WLLoad set.
-        If Not I_WL Then Db.TriggerCool = Convert.ToSingle(Cooling.Value)
+        If Not I_WL Then DB.Db.TriggerCool = Convert.ToSingle(Cooling.Value)
     End Sub
 
     Private Sub Heating_ValueChanged(sender As Object, e As EventArgs) Handles Heating.ValueChanged
-        If Not I_WL Then Db.TriggerHeat = Convert.ToSingle(Heating.Value)
+        If Not I_WL Then DB.Db.TriggerHeat = Convert.ToSingle(Heating.Value)
     End Sub
 
     Private Sub Affiche_Data()
-        With Db.Old_datarecord
-            ABaro.Text = Db.VN(.sealevelpressure).ToString              'Baro 
+        With DB.Db.Old_datarecord
+            ABaro.Text = DB.Db.FormatOneDecimal(.sealevelpressure).ToString              'Baro 
             AGust.Text = .hiWindSpeed.ToString                          ' wind gust 10Min
             AWind.Text = .windSpeed.ToString                            'wind speed 
             ADir.Text = .windDirection.ToString                         'Dir
@@ -528,10 +528,10 @@ Public Class formexe
     End Sub
 
     ''' <summary>
-    ''' Keeps Db.I_RepIni in step with typed edits and with the path Lit_Ini puts in the box.
+    ''' Keeps DB.Db.I_RepIni in step with typed edits and with the path Lit_Ini puts in the box.
     ''' </summary>
     Private Sub VPRepert_TextChanged(sender As Object, e As EventArgs) Handles VPRepert.TextChanged
-        Db.I_RepIni = VPRepert.Text
+        DB.Db.I_RepIni = VPRepert.Text
     End Sub
 
     Private Sub ChargeLang()
@@ -714,10 +714,10 @@ Public Class formexe
     ''' </summary>
     Private Sub Test_db()
         ' test db à partir de l'état existant
-        If Db.Db.db.State = ConnectionState.Closed Then
-            Db.Connexion_DB()                                                                                   ' tente une reconnexion
+        If DB.Db._connection.State = ConnectionState.Closed Then
+            DB.Db.Connexion_DB()                                                                                   ' tente une reconnexion
 
-            If Db.Db.db.State = ConnectionState.Closed Then
+            If DB.Db._connection.State = ConnectionState.Closed Then
                 StatusLed.Image = My.Resources.led_rouge
             Else
                 StatusLed.Image = My.Resources.led_vert
@@ -763,7 +763,7 @@ Public Class formexe
     End Sub
     Private Sub FinTime(sender As Object, e As EventArgs)
         DBwait.Stop()
-        If Db.TraitConnect Then
+        If DB.Db.TraitConnect Then
             connectErr = True
         Else
             connectErr = False
@@ -783,9 +783,9 @@ Public Class formexe
         ' The next pass starts 30 s (Interval 30000) after this one ends.
         Timer2.Enabled = False
         Timer2.Stop()
-        ' With Db.NoADSL set, polling stays stopped. Only Charge, directly or via
+        ' With DB.Db.NoADSL set, polling stays stopped. Only Charge, directly or via
         ' MySpecialEventHandler, enables Timer2 again.
-        If Db.NoADSL Then Exit Sub
+        If DB.Db.NoADSL Then Exit Sub
         If Running Then
             VP2read.Cherche_Fichier()                                           'recherche immediate
             Timer2.Enabled = True

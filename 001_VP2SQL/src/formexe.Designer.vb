@@ -16,7 +16,6 @@ Partial Class formexe
         MyBase.Dispose(Disposing)
     End Sub
     'Requise par le Concepteur Windows Form
-    Private components As System.ComponentModel.IContainer
 	'REMARQUE : la procédure suivante est requise par le Concepteur Windows Form
 	'Elle peut être modifiée à l'aide du Concepteur Windows Form.  Ne la modifiez pas
 	'à l'aide de l'éditeur de code.
@@ -835,80 +834,9 @@ Partial Class formexe
         Me.PerformLayout()
 
     End Sub
-    Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
-    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
-    Friend WithEvents NotifyIcon2 As System.Windows.Forms.NotifyIcon
-    Friend WithEvents ToolTip2 As System.Windows.Forms.ToolTip
-    Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
-    Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
     Friend WithEvents HelpProvider1 As System.Windows.Forms.HelpProvider
-    Friend WithEvents FolderBrowserDialog2 As System.Windows.Forms.FolderBrowserDialog
     Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents AboutData2SQLToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents MenuStrip2 As System.Windows.Forms.MenuStrip
-    Friend WithEvents ChargementToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents DémarrerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ArrêterToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents QuitteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents CacherToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents AutomatiqueToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents DonnéesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents BaseDeDonnéesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents AProposToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents Setup As System.Windows.Forms.GroupBox
-    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
-    Friend WithEvents Cooling As System.Windows.Forms.NumericUpDown
-    Public WithEvents Label13 As System.Windows.Forms.Label
-    Friend WithEvents Heating As System.Windows.Forms.NumericUpDown
-    Public WithEvents Label9 As System.Windows.Forms.Label
-    Public WithEvents Label10 As System.Windows.Forms.Label
-    Public WithEvents Label11 As System.Windows.Forms.Label
-    Public WithEvents Altitude As System.Windows.Forms.TextBox
-    Friend WithEvents Label12 As System.Windows.Forms.Label
-    Friend WithEvents DataBaseLoading As System.Windows.Forms.GroupBox
-    Friend WithEvents GroupVP As System.Windows.Forms.GroupBox
-    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
-    Friend WithEvents VPFichier As System.Windows.Forms.TextBox
-    Friend WithEvents VPLastDBRecTZ As System.Windows.Forms.TextBox
-    Friend WithEvents VPLastDBTS As System.Windows.Forms.TextBox
-    Friend WithEvents Label6 As System.Windows.Forms.Label
-    Friend WithEvents Label4 As System.Windows.Forms.Label
-    Friend WithEvents Label3 As System.Windows.Forms.Label
-    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
-    Friend WithEvents VPRepert As System.Windows.Forms.TextBox
-    Friend WithEvents selRep As System.Windows.Forms.Button
-    Friend WithEvents WL As System.Windows.Forms.CheckBox
-    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
-    Friend WithEvents gropencours As System.Windows.Forms.GroupBox
-    Friend WithEvents label22 As System.Windows.Forms.Label
-    Friend WithEvents ARad As System.Windows.Forms.TextBox
-    Friend WithEvents Label16 As System.Windows.Forms.Label
-    Friend WithEvents Auv As System.Windows.Forms.TextBox
-    Friend WithEvents Label15 As System.Windows.Forms.Label
-    Friend WithEvents APluJ As System.Windows.Forms.TextBox
-    Friend WithEvents label20 As System.Windows.Forms.Label
-    Friend WithEvents APlu As System.Windows.Forms.TextBox
-    Friend WithEvents label21 As System.Windows.Forms.Label
-    Friend WithEvents ABaro As System.Windows.Forms.TextBox
-    Friend WithEvents Label7 As System.Windows.Forms.Label
-    Friend WithEvents AGust As System.Windows.Forms.TextBox
-    Friend WithEvents Label5 As System.Windows.Forms.Label
-    Friend WithEvents AWind As System.Windows.Forms.TextBox
-    Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents AHum As System.Windows.Forms.TextBox
-    Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents ATemp As System.Windows.Forms.TextBox
-    Friend WithEvents ADir As System.Windows.Forms.TextBox
-    Friend WithEvents Label8 As System.Windows.Forms.Label
-    Friend WithEvents LogsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents VisualiseToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents EffaceToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Timer1 As System.Windows.Forms.Timer
-    Public WithEvents StatusLed As System.Windows.Forms.PictureBox
-    Friend WithEvents Timer3 As System.Windows.Forms.Timer
-    Friend WithEvents LogEF As System.Windows.Forms.CheckBox
-    Friend WithEvents Timer2 As System.Windows.Forms.Timer
 #End Region
 End Class

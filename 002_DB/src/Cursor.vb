@@ -75,10 +75,5 @@ Friend NotInheritable Class UnsafeNativeMethods
         Public Y As Integer
     End Structure
 
-    Public Structure _RecTs
-        Public Recdatetz As ULong
-        Public Tstamp As ULong
-
-    End Structure
 
 End Class

@@ -2,6 +2,8 @@ Imports System.Data.Odbc
 Imports System.Text
 
 Public Module MinMax
+    Dim cmd As OdbcCommand
+    Dim Reader As OdbcDataReader
 
     ''' <summary>
     ''' One tracked extreme: its value plus the reading time as a packed timestamp, a UTC date and a
@@ -315,7 +317,7 @@ Public Module MinMax
 		End If
 
 	Catch ex As Exception
-		WeatherDatabase.WriteLog("recup_minmax" & vbCr & ex.ToString & vbCr)
+		WeatherDatabase.Log("recup_minmax" & vbCr & ex.ToString & vbCr)
 	End Try
 		' Reached even after the outer catch has logged an exception, so a failed restore that did
 		' not close the connection still reports True.
@@ -458,10 +460,10 @@ Public Module MinMax
         Dim reqy As String
         If WeatherDatabase._connection.State = ConnectionState.Closed Then Return False
 
-        ' Only drivers whose name starts with "My" get a USE statement selecting DatabaseName
-        ' first. A DriverName shorter than two characters throws at Substring.
-        If WeatherDatabase.DriverName.Substring(0, 2) = "My" Then
-            reqy = " USE " & WeatherDatabase.DatabaseName
+        ' Only drivers whose name starts with "My" get a USE statement selecting I_db
+        ' first. A I_drv shorter than two characters throws at Substring.
+        If WeatherDatabase.I_drv.Substring(0, 2) = "My" Then
+            reqy = " USE " & WeatherDatabase.I_db
             cmd = New OdbcCommand(reqy, WeatherDatabase._connection)
             cmd.ExecuteNonQuery()
         End If
@@ -483,7 +485,7 @@ Public Module MinMax
                 "Source: " & ex1.Errors(i).Source & vbCrLf & _
                 "Procedure: " & ex1.Errors(i).Procedure & vbCrLf)
             Next
-            WeatherDatabase.WriteLog("Erreur SQL : minimaxi" & WeatherDatabase.I_table & sb.ToString())
+            WeatherDatabase.Log("Erreur SQL : minimaxi" & WeatherDatabase.I_table & sb.ToString())
             Try
 				If Not WeatherDatabase._connection.State = ConnectionState.Open Then
 					Call WeatherDatabase.Connexion_DB()
@@ -496,7 +498,7 @@ Public Module MinMax
                 cmd.ExecuteNonQuery()
             Catch
                 If WeatherDatabase._connection.State = ConnectionState.Closed Then
-                    WeatherDatabase.WriteLog(vbCr & "Pas de connexion DB " & CurrentRecord.RecDateTZ.ToString & "  err" & vbCr & reqq & vbCr & ex1.ToString)
+                    WeatherDatabase.Log(vbCr & "Pas de connexion DB " & CurrentRecord.RecDateTZ.ToString & "  err" & vbCr & reqq & vbCr & ex1.ToString)
                     Return False
                 End If
                 Return False
@@ -504,7 +506,7 @@ Public Module MinMax
         Catch ex As Exception
             ' Any other failure is logged with the full statement and reported as False, and no
             ' row is created for the day.
-            WeatherDatabase.WriteLog(vbCr & "Erreur minimaxi " & CurrentRecord.RecDateTZ.ToString & "  err" & vbCr & reqq & vbCr & ex.ToString)
+            WeatherDatabase.Log(vbCr & "Erreur minimaxi " & CurrentRecord.RecDateTZ.ToString & "  err" & vbCr & reqq & vbCr & ex.ToString)
             Return False
 		End Try
 
@@ -520,8 +522,8 @@ Public Module MinMax
 		If WeatherDatabase._connection.State = ConnectionState.Closed Then Return False
 		Try
 			Try
-				If WeatherDatabase.DriverName.Substring(0, 2) = "My" Then
-					reqy = " USE " & WeatherDatabase.DatabaseName
+				If WeatherDatabase.I_drv.Substring(0, 2) = "My" Then
+					reqy = " USE " & WeatherDatabase.I_db
 					cmd = New OdbcCommand(reqy, WeatherDatabase._connection)
 					cmd.ExecuteNonQuery()
 				End If
@@ -697,7 +699,7 @@ Public Module MinMax
 			If reqx = "" Then Return True
 
 
-			WeatherDatabase.WriteLog("Erreur  base de données *" & vbCr & reqx & vbCr & ex.ToString & vbCr & "perte d'accès à la base de données" & vbCr & "Tentative de reprise")
+			WeatherDatabase.Log("Erreur  base de données *" & vbCr & reqx & vbCr & ex.ToString & vbCr & "perte d'accès à la base de données" & vbCr & "Tentative de reprise")
 			If WeatherDatabase._connection.State = ConnectionState.Closed Then
 				Return False
 			End If
@@ -705,8 +707,8 @@ Public Module MinMax
 			Try
 				' The statement is retried after re-selecting the database only for drivers whose
 				' name starts with "My".
-				If WeatherDatabase.DriverName.Substring(0, 2) = "My" Then
-					reqy = " USE " & WeatherDatabase.DatabaseName
+				If WeatherDatabase.I_drv.Substring(0, 2) = "My" Then
+					reqy = " USE " & WeatherDatabase.I_db
 					cmd = New OdbcCommand(reqy, WeatherDatabase._connection)
 					cmd.ExecuteNonQuery()
 					cmd = New OdbcCommand(reqx, WeatherDatabase._connection)
@@ -716,7 +718,7 @@ Public Module MinMax
 				' MsgBox is modal, so processing of readings waits here until the dialog is
 				' closed.
 				Dim result = MsgBox("Erreur base de données  non récupérable TABLE MiniMaxi" & WeatherDatabase.I_table & vbCr & "perte d'accès à la base de données" & vbCr & "Arrêt de l'application", MsgBoxStyle.OkOnly, "Base de données").ToString()
-				WeatherDatabase.WriteLog("Erreur base de données  non récupérable TABLE MiniMaxi" & vbCr & reqx & vbCr & ex2.ToString & vbCr & "perte d'accès à la base de données" & vbCr & "Arrêt de l'application")
+				WeatherDatabase.Log("Erreur base de données  non récupérable TABLE MiniMaxi" & vbCr & reqx & vbCr & ex2.ToString & vbCr & "perte d'accès à la base de données" & vbCr & "Arrêt de l'application")
                 '*****************************************************************************************
                 'appel alert
                 '*****************************************************************************************
@@ -778,7 +780,7 @@ Public Module MinMax
             SondeJour(19).ValSonde = CSng(Reader(16)) + CSng(WeatherDatabase.DataRecord.UV)
 
         Catch ex As Exception
-            WeatherDatabase.WriteLog("calc_avg" & ex.ToString)
+            WeatherDatabase.Log("calc_avg" & ex.ToString)
         End Try
 
         Return True

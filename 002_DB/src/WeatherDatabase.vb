@@ -2,7 +2,7 @@ Imports System.Data.Odbc
 ''' <summary>
 ''' All state is Shared: one connection, one current record and one previous record per process.
 ''' </summary>
-Public Class WeatherDatabase
+Public Class Db
     Public Shared Old_datarecord As _DATARECORD
     Public Shared DataRecord As _DATARECORD
     Public Shared _connection As OdbcConnection
@@ -10,15 +10,15 @@ Public Class WeatherDatabase
     Public Shared cmd As OdbcCommand
     Public Shared Reader As OdbcDataReader
     Public Shared I_table As String
-    Public Shared Password As String
-    Public Shared DriverName As String
+    Public Shared I_pw As String
+    Public Shared I_drv As String
     Public Shared I_port As String
     Public Shared I_host As String
     Public Shared I_user As String
-    Public Shared DatabaseName As String
+    Public Shared I_db As String
     Public Shared I_fichier As String
     Public Shared Dsn As String
-    Public Shared IniDirectory As String
+    Public Shared I_RepIni As String
     Public Shared TstampInit As ULong
     Public Shared DataRecordLive As ULong
     Public Shared nbRecPerHour As Integer
@@ -35,6 +35,9 @@ Public Class WeatherDatabase
     Public Shared recup_db As Boolean
     Public Shared HS As Boolean
     Public Shared I_Out As Boolean
+    Public Shared RecdateTZInit As ULong
+    Public Shared NoADSL As Boolean
+    Public Shared Event MySpecialEvent()
     Private Structure NativeMessage
         Public hWnd As Integer
         Public MESSAGE As Integer
@@ -147,6 +150,12 @@ Public Class WeatherDatabase
         Public rain_daily As Single
         Public last24hrrain As Single
         Public vp2 As Boolean
+        Public amj As String
+    End Structure
+    Public Structure _RecTs
+        Public Recdatetz As ULong
+        Public Tstamp As ULong
+
     End Structure
     Public Shared TS_minimaxi As ULong
     Public Shared Recup_jour As Boolean
@@ -166,7 +175,7 @@ Public Class WeatherDatabase
     ''' during long work.
     ''' </summary>
     Private Shared Sub MyDoEvents()
-        Dim lpMsg As WeatherDatabase.NativeMessage
+        Dim lpMsg As Db.NativeMessage
         Do While (PeekMessage(lpMsg, Nothing, 0, 0, PM_REMOVE) <> 0)
             TranslateMessage(lpMsg)
             DispatchMessage(lpMsg)
@@ -228,10 +237,10 @@ Public Class WeatherDatabase
                     & "Source: " & sqlex.Errors(n).Source & ControlChars.CrLf _
                     & "Procedure: " & sqlex.Errors(n).Procedure & ControlChars.CrLf)
                 Next
-                WriteLog("Erreur SQL : " & I_table & msg.ToString())
+                Log("Erreur SQL : " & I_table & msg.ToString())
 
             Catch ex As System.Exception
-                WriteLog("Erreur à l'insertion " & DataRecord.packedTime & " " & DataRecord.recdateTZ.ToString & "  err" & vbCr & DbloRequete & vbCr & ex.ToString)
+                Log("Erreur à l'insertion " & DataRecord.packedTime & " " & DataRecord.recdateTZ.ToString & "  err" & vbCr & DbloRequete & vbCr & ex.ToString)
             End Try
         ' Insert errors are only logged. The caller gets False only when retry is set or the
         ' connection is closed.
@@ -283,23 +292,23 @@ Public Class WeatherDatabase
         End Try
         _connection = New OdbcConnection
         If I_type_acces Then
-            _connection.ConnectionString = "DSN=" & Dsn & ";UID=" & I_user & ";PWD=" & Password & ";"
-        ElseIf DriverName.Substring(0, 2) = "My" Then
+            _connection.ConnectionString = "DSN=" & Dsn & ";UID=" & I_user & ";PWD=" & I_pw & ";"
+        ElseIf I_drv.Substring(0, 2) = "My" Then
             ' For "My" drivers the PWD key is left out entirely when the password is empty.
-            If Password = "" Then
-                _connection.ConnectionString = "Driver={" & DriverName & "}; Server=" & I_host & ";Port=" & I_port & ";Database=" & DatabaseName & ";Uid=" & I_user & ";option=3;"
+            If I_pw = "" Then
+                _connection.ConnectionString = "Driver={" & I_drv & "}; Server=" & I_host & ";Port=" & I_port & ";Database=" & I_db & ";Uid=" & I_user & ";option=3;"
             Else
-                _connection.ConnectionString = "Driver={" & DriverName & "}; Server=" & I_host & ";Port=" & I_port & ";Database=" & DatabaseName & ";Uid=" & I_user & ";PWD=" & Password & ";option=3;"
+                _connection.ConnectionString = "Driver={" & I_drv & "}; Server=" & I_host & ";Port=" & I_port & ";Database=" & I_db & ";Uid=" & I_user & ";PWD=" & I_pw & ";option=3;"
             End If
         Else
-            _connection.ConnectionString = "DRIVER={" & DriverName & "};SERVER=" & I_host & ";Port=" & I_port & ";DATABASE=" & DatabaseName & ";UID=" & I_user & ";PWD=" & Password & ";option=3;"
+            _connection.ConnectionString = "DRIVER={" & I_drv & "};SERVER=" & I_host & ";Port=" & I_port & ";DATABASE=" & I_db & ";UID=" & I_user & ";PWD=" & I_pw & ";option=3;"
         End If
 
         Try
             _connection.Open()
-            ' DriverName must have at least two characters even in DSN mode, or Substring throws.
+            ' I_drv must have at least two characters even in DSN mode, or Substring throws.
             ' A "Po" prefix selects PostgreSQL, whose session encoding is forced to UTF-8.
-            If DriverName.Substring(0, 2) = "Po" Then
+            If I_drv.Substring(0, 2) = "Po" Then
                 DbloRequete = "SET client_encoding TO 'UTF8';"
                 cmd = New OdbcCommand(DbloRequete, _connection)
                 cmd.ExecuteNonQuery()
@@ -315,7 +324,7 @@ Public Class WeatherDatabase
             If Not running And Not hasrun Then
                 Try
                     _connection.Open()
-                    If DriverName.Substring(0, 2) = "Po" Then
+                    If I_drv.Substring(0, 2) = "Po" Then
                         DbloRequete = "SET client_encoding TO 'UTF8';"
                         cmd = New OdbcCommand(DbloRequete, _connection)
                         cmd.ExecuteNonQuery()
@@ -328,7 +337,7 @@ Public Class WeatherDatabase
                 ' The password is removed before the connection string goes to the log file.
                 Dim loggedConnection As New OdbcConnectionStringBuilder(_connection.ConnectionString)
                 loggedConnection.Remove("PWD")
-                WriteLog(Now.ToString & "Connection KO, paramètres invalides" & vbCr & loggedConnection.ConnectionString & vbCr & Err.ToString)
+                Log(Now.ToString & "Connection KO, paramètres invalides" & vbCr & loggedConnection.ConnectionString & vbCr & Err.ToString)
                 Dim result As MsgBoxResult = MsgBox("Connection KO, paramètres invalides" & vbCr & _connection.ConnectionString & vbCr & Err.ToString, MsgBoxStyle.Information, "OK")
                 _connection = Nothing
             ElseIf Not hasrun Then
@@ -369,7 +378,7 @@ Public Class WeatherDatabase
                 Return True
             End If
             _connection.Open()
-            If DriverName.Substring(0, 2) = "Po" Then
+            If I_drv.Substring(0, 2) = "Po" Then
                 DbloRequete = "SET client_encoding TO 'UTF8';"
                 cmd = New OdbcCommand(DbloRequete, _connection)
                 cmd.ExecuteNonQuery()
@@ -424,7 +433,7 @@ Public Class WeatherDatabase
 
         dbloRequete = "SELECT TABLE_NAME FROM information_schema.TABLES WHERE  TABLE_SCHEMA=?"
         cmd = New OdbcCommand(dbloRequete, _connection)
-        cmd.Parameters.AddWithValue("@schema", If(DatabaseName, ""))
+        cmd.Parameters.AddWithValue("@schema", If(I_db, ""))
         Reader = cmd.ExecuteReader
         Try
             ' Returns True at once when the data table already exists. Otherwise the user is asked
@@ -446,8 +455,8 @@ Public Class WeatherDatabase
         If result = MsgBoxResult.No Then
             Return False
         End If
-        If DriverName.Substring(0, 2) = "My" Then
-            loRequetes = " USE " & DatabaseName
+        If I_drv.Substring(0, 2) = "My" Then
+            loRequetes = " USE " & I_db
             cmd = New OdbcCommand(loRequetes, _connection)
             cmd.ExecuteNonQuery()
         End If
@@ -459,8 +468,8 @@ Public Class WeatherDatabase
         Try
 
 
-            If DriverName.Substring(0, 2) = "My" Then
-                loRequetes = " USE " & DatabaseName
+            If I_drv.Substring(0, 2) = "My" Then
+                loRequetes = " USE " & I_db
                 cmd = New OdbcCommand(loRequetes, _connection)
                 cmd.ExecuteNonQuery()
             End If
@@ -482,7 +491,7 @@ Public Class WeatherDatabase
         dbloRequete = "CREATE table   " & I_table & " ( tstamp bigint NOT NULL,recdateUTC bigint,recdateTZ bigint,winddir real,windspeed real,windgust real,indoorhumidity real,outdoorhumidity real,indoortemperature real,outdoortemperature real,hioutdoortemperature real,lowoutdoortemperature real,barometricpressure real,evapotranspiration real,uvindex real,solarradiation real,windchill real,indoorheatindex real,outdoorheatindex real,dewpoint real,frostpoint real,sealevelpressure real,barometer3H real,pressurealtitude real,cloudbase real,airdensity real,virtualtemperature real,vaporpressure real,windrun real,windrundaily real,windrunmonthly real,windrunyearly real,moonphase real,daily_ET real, daily_UV real, daily_SolarRad  real,instantrain real ,rain_hourly real ,rain_daily real ,last24hrrain real,rain_monthly real,rain_yearly real ,rain_total real,rainrate real,hiuv real,hisolarrad real,hiTHSW real,lowTHSW real,hiTHW real,lowTHW real,degdaysheating real,degdayscooling real,degdaysheatingdaily real,degdayscoolingdaily real,degdaysheatingmonthly real,degdayscoolingmonthly real,degdaysheatingyearly real,degdayscoolingyearly real,ch1temperature real,ch1humidity real,ch2temperature real,ch2humidity real,ch3temperature real,ch3humidity real,   " & _
       "soil1temperature real,soil1moisture real,leaf1Wetness real,soil2temperature real,soil2moisture real,leaf2Wetness real,soil3temperature real,soil3moisture real,leaf3Wetness real,soil4temperature real,soil4moisture real,leaf4Wetness real,CONSTRAINT V" & I_table & "_pkey PRIMARY KEY (Tstamp))"
         ' The MySQL engine and charset clause is appended only for "My" drivers.
-        If DriverName.Substring(0, 2) = "My" Then
+        If I_drv.Substring(0, 2) = "My" Then
             dbloRequete = dbloRequete & " ENGINE=InnoDB DEFAULT CHARSET=latin1;"
         End If
 
@@ -499,8 +508,8 @@ Public Class WeatherDatabase
             DbloRequete_ = "drop table MiniMaxi" & I_table & ";"
             Try
 
-                If DriverName.Substring(0, 2) = "My" Then
-                    loRequetes = " USE " & DatabaseName
+                If I_drv.Substring(0, 2) = "My" Then
+                    loRequetes = " USE " & I_db
                     cmd = New OdbcCommand(loRequetes, _connection)
                     cmd.ExecuteNonQuery()
                 End If
@@ -517,7 +526,7 @@ Public Class WeatherDatabase
                 cmd.ExecuteNonQuery()
             Catch ex2 As Exception
                 result = MsgBox("La table n'a pas pu être créée !!!" & vbCr & ex2.ToString, MsgBoxStyle.Critical, "Erreur critique")
-                WriteLog(Date.Now.ToString & "La table n'a pas pu être créée !!!" & vbCr & ex2.ToString)
+                Log(Date.Now.ToString & "La table n'a pas pu être créée !!!" & vbCr & ex2.ToString)
                 If result = MsgBoxResult.No Then
                     Return False
                 End If
@@ -550,8 +559,8 @@ Public Class WeatherDatabase
         If _connection.State = ConnectionState.Closed Then
             Return False
         End If
-        If DriverName.Substring(0, 2) = "My" Then
-            loRequetes = " USE " & DatabaseName
+        If I_drv.Substring(0, 2) = "My" Then
+            loRequetes = " USE " & I_db
             cmd = New OdbcCommand(loRequetes, _connection)
             cmd.ExecuteNonQuery()
         End If
@@ -561,7 +570,7 @@ Public Class WeatherDatabase
         "soil1temperature_mini  real,TStamp_soil1temperature_mini  bigint,recdate_soil1temperature_mini  bigint,recdateTZ_soil1temperature_mini  bigint,soil1temperature_maxi  real,TStamp_soil1temperature_maxi  bigint,recdate_soil1temperature_maxi  bigint,recdateTZ_soil1temperature_maxi  bigint,soil2temperature_mini  real,TStamp_soil2temperature_mini  bigint,recdate_soil2temperature_mini  bigint,recdateTZ_soil2temperature_mini  bigint,soil2temperature_maxi  real,TStamp_soil2temperature_maxi  bigint,recdate_soil2temperature_maxi  bigint,recdateTZ_soil2temperature_maxi  bigint,soil3temperature_mini  real,TStamp_soil3temperature_mini  bigint,recdate_soil3temperature_mini  bigint,recdateTZ_soil3temperature_mini  bigint,soil3temperature_maxi  real,TStamp_soil3temperature_maxi  bigint,recdate_soil3temperature_maxi  bigint,recdateTZ_soil3temperature_maxi  bigint,soil1moisture_mini  real,TStamp_soil1moisture_mini  bigint,recdate_soil1moisture_mini  bigint,recdateTZ_soil1moisture_mini  bigint,soil1moisture_maxi  real,TStamp_soil1moisture_maxi  bigint,recdate_soil1moisture_maxi  bigint,recdateTZ_soil1moisture_maxi  bigint,soil2moisture_mini  real,TStamp_soil2moisture_mini  bigint,recdate_soil2moisture_mini  bigint,recdateTZ_soil2moisture_mini  bigint,soil2moisture_maxi  real,TStamp_soil2moisture_maxi  bigint,recdate_soil2moisture_maxi  bigint,recdateTZ_soil2moisture_maxi  bigint,soil3moisture_mini  real,TStamp_soil3moisture_mini  bigint,recdate_soil3moisture_mini  bigint,recdateTZ_soil3moisture_mini  bigint,soil3moisture_maxi  real,TStamp_soil3moisture_maxi  bigint,recdate_soil3moisture_maxi  bigint,recdateTZ_soil3moisture_maxi  bigint, CONSTRAINT MiniMaxi" & I_table & "_pkey PRIMARY KEY (Tstamp)) "
 
         Try
-            If DriverName.Substring(0, 2) = "My" Then
+            If I_drv.Substring(0, 2) = "My" Then
                 dbloRequete = dbloRequete & " ENGINE=InnoDB DEFAULT CHARSET=latin1;"
             End If
 
@@ -574,8 +583,8 @@ Public Class WeatherDatabase
             Try
                 cmd = New OdbcCommand(DbloRequete_, _connection)
                 cmd.ExecuteNonQuery()
-                If DriverName.Substring(0, 2) = "My" Then
-                    loRequetes = " USE " & DatabaseName
+                If I_drv.Substring(0, 2) = "My" Then
+                    loRequetes = " USE " & I_db
                     cmd = New OdbcCommand(DbloRequete_, _connection)
                     cmd.ExecuteNonQuery()
                 End If
@@ -586,6 +595,21 @@ Public Class WeatherDatabase
                 Return False
             End Try
         End Try
+    End Function
+    ''' <summary>
+    ''' Tstamp and recdatetz of the newest stored row, zeros for an empty table. Uses the
+    ''' connection as it stands.
+    ''' </summary>
+    Public Shared Function GetRecTs() As _RecTs
+        Dim RecTs As New _RecTs
+        cmd = New OdbcCommand("select tstamp,recdatetz from " & I_table & " order by 1 desc limit 1;", _connection)
+        Reader = cmd.ExecuteReader
+        If Reader.Read Then
+            RecTs.Tstamp = Reader("tstamp")
+            RecTs.Recdatetz = Reader("recdatetz")
+        End If
+        Reader.Close()
+        Return RecTs
     End Function
     ''' <summary>
     ''' Seeds Old_datarecord from the newest stored row, so running totals carry on across restarts.
@@ -690,7 +714,7 @@ Public Class WeatherDatabase
     ''' File number 2 is fixed, so it must not be open elsewhere when this is called. Errors are
     ''' swallowed, and the function returns False in every case.
     ''' </summary>
-    Public Shared Function WriteLog(ByVal Ligne As String) As Boolean
+    Public Shared Function Log(ByVal Ligne As String) As Boolean
         Try
             FileOpen(2, METEO_LOG, OpenMode.Append, OpenAccess.Write)
             PrintLine(2, Ligne)
@@ -767,7 +791,7 @@ Public Class WeatherDatabase
             tables = "SELECT TABLE_NAME FROM information_schema.TABLES WHERE table_name=? and TABLE_SCHEMA=?"
             cmd = New OdbcCommand(tables, _connection)
             cmd.Parameters.AddWithValue("@table", If(I_table, ""))
-            cmd.Parameters.AddWithValue("@schema", If(DatabaseName, ""))
+            cmd.Parameters.AddWithValue("@schema", If(I_db, ""))
             Reader = cmd.ExecuteReader
             Try
 
@@ -877,7 +901,7 @@ Public Class WeatherDatabase
     ''' Unlike DateToTimestamp, the reading is not converted; only the epoch goes through
     ''' ToUniversalTime.
     ''' </summary>
-    Public Shared Function DateToTimestampTZ(ByRef Recdate As String) As ULong
+    Public Shared Function Dat2TsTZ(ByRef Recdate As String) As ULong
         Dim td1, epoch As DateTime
 
         td1 = New DateTime(Recdate.Substring(0, 4), Recdate.Substring(4, 2), Recdate.Substring(6, 2), Recdate.Substring(8, 2), Recdate.Substring(10, 2), 0)
@@ -1098,7 +1122,7 @@ Public Class WeatherDatabase
 
             ' total db = old total + rain
         Catch ex As Exception
-            WriteLog(DataRecord.recdateTZ.ToString & vbCr & ex.ToString)
+            Log(DataRecord.recdateTZ.ToString & vbCr & ex.ToString)
         End Try
 
         Return True
@@ -1107,14 +1131,14 @@ Public Class WeatherDatabase
         Return Math.Log(number) / 2.30258509299405# 'ln(number)/ln(10)
 
     End Function
-    Public Shared Function FahrenheitToCelsius(ByVal F As Single) As Single
+    Public Shared Function F2C(ByVal F As Single) As Single
         Return Math.Round((F - 32) / 1.8F, 1)
     End Function
-    Public Shared Function InchHgToHPa(ByVal Hg As Single) As Single
+    Public Shared Function Hg2hPa(ByVal Hg As Single) As Single
         ' The input is in thousandths of an inch of mercury: 29920 gives about 1013.2 hPa.
         Return Hg * 0.0338639
     End Function
-    Public Shared Function InchesToCentimetres(ByVal Inch As Single) As Double
+    Public Shared Function In2cm(ByVal Inch As Single) As Double
         Return CSng(Math.Round(Inch * 2.54F, 2))
     End Function
     Private Shared Function VaporPress(ByVal PRose As Double) As Double
