@@ -16,7 +16,7 @@ Module Module1
     ''' </summary>
     Public METEO_INI As System.String = METEO_REPERT & "\VP2SQL.INI"
     Public METEO_DB As System.String = METEO_REPERT & "\VP2SQL.DB"
-    Public METEO_LOG As System.String = METEO_REPERT & "\VP22SQL.LOG"
+    Public METEO_LOG As System.String = METEO_REPERT & "\DATA2SQL.LOG"
     ''' <summary>
     ''' Indexed by calendar year, 0 to 2022. Column 0 holds the start of that year's summer range
     ''' and column 1 holds its end, both in epoch seconds as read by HeureEte.
@@ -64,7 +64,7 @@ Module Module1
     Private msg_ As msg
     Public I_Repinit As String
     Public I_auto As Boolean
-    Public I_lang As String
+    Public I_lang As String = "fr"
 
     Public Structure POINTAPI
         Dim X As Integer

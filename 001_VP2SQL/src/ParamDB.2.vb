@@ -23,7 +23,7 @@ Public Class ParamDB
         ElseIf Port.Text = "" Then
             reponse = MsgBox(trad_14, MsgBoxStyle.Critical, trad_err)
         ElseIf table.Text = "" Then
-            reponse = MsgBox(trad_14, MsgBoxStyle.Critical, trad_err)
+            reponse = MsgBox(trad_15, MsgBoxStyle.Critical, trad_err)
         ElseIf user.Text = "" Then
             reponse = MsgBox(trad_16, MsgBoxStyle.Critical, trad_err)
         Else
@@ -36,7 +36,7 @@ Public Class ParamDB
                 Exit Function
             End Try
             If database.Text = "" Then
-                reponse = MsgBox(18, MsgBoxStyle.Critical, trad_err)
+                reponse = MsgBox(trad_18, MsgBoxStyle.Critical, trad_err)
             Else
                 DB.Db.I_host = host.Text
                 DB.Db.I_port = Port.Text

@@ -180,7 +180,6 @@ Public Class formexe
         Catch e As Exception
             FileClose(1)
             dbOK = False
-            Form.ActiveForm.ShowDialog(Me)
             Exit Sub
         End Try
         Try
@@ -197,7 +196,7 @@ Public Class formexe
         Catch e As Exception
         End Try
         FileClose(1)
-        set_lang()
+        ChargeLang()
     End Sub
 
     ''' <summary>
@@ -223,6 +222,8 @@ Public Class formexe
         pluie1 = True                                                            '10/05/2017
         drv = ""
         AutomatiqueToolStripMenuItem.CheckState = CheckState.Unchecked           ' pas de démarrage auto par défaut
+        DB.Db.METEO_LOG = METEO_LOG
+        trad()
         Try
             Lit_Ini()                                                            'lit le INI
             Lit_DB()
