@@ -6,10 +6,9 @@ Imports DB
 Module Module1
     Public METEO_REPERT As System.String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.Personal)
     ''' <summary>
-    ''' This path is built from DB.Db.METEO_REPERT, not from this module's METEO_REPERT. Changing
-    ''' the folder here does not move the copy file.
+    ''' Working copy of the archive being read, in this module's METEO_REPERT.
     ''' </summary>
-    Public METEO_COPY As System.String = DB.Db.METEO_REPERT & "\VP2SQL.wlk"
+    Public METEO_COPY As System.String = METEO_REPERT & "\VP2SQL.wlk"
     ''' <summary>
     ''' These paths are computed once, when the module initializes. Reassigning METEO_REPERT later
     ''' does not update them.

@@ -227,6 +227,7 @@ Public Class VP2read
         ''on récupère les noms de fichiers
         Dim di As New IO.DirectoryInfo(DB.Db.I_RepIni)
         Dim aryFi As IO.FileInfo() = di.GetFiles("*.wlk")
+        Array.Sort(aryFi, Function(a, b) String.CompareOrdinal(a.Name, b.Name))
         Dim dd As Integer = aryFi.Length
         Dim filesArray(dd) As String
         Dim daFi As IO.FileInfo

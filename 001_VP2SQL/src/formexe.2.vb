@@ -379,11 +379,6 @@ Public Class formexe
     Private Sub DémarrerToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DémarrerToolStripMenuItem.Click
         DB.Db.Log(" " & vbCrLf & trad_11 & Now.ToString + vbCrLf + "Logs..... " + vbCrLf)
 
-        DB.Db.Altitude = CSng(Altitude.Text)
-        DB.Db.TriggerHeat = Convert.ToSingle(Heating.Value)
-        DB.Db.TriggerCool = Convert.ToSingle(Cooling.Value)
-        Sauve_ini()
-        Running = IsRunning(True)
         Charge()
         MaJ_textF()
     End Sub

@@ -5,7 +5,7 @@ Imports System.Data.Odbc
 Public Class Db
     Public Shared Old_datarecord As _DATARECORD
     Public Shared DataRecord As _DATARECORD
-    Public Shared _connection As OdbcConnection
+    Public Shared _connection As New OdbcConnection
     Public Shared Station As String
     Public Shared cmd As OdbcCommand
     Public Shared Reader As OdbcDataReader
