@@ -5,6 +5,6 @@
 set -eu
 here=$(cd "$(dirname "$0")" && pwd)
 export DEBIAN_FRONTEND=noninteractive
-apt-get install -y -q mono-complete xvfb xauth x11-utils unixodbc odbc-postgresql postgresql >/dev/null
+apt-get install -y -q mono-complete xvfb xauth x11-utils openbox unixodbc odbc-postgresql postgresql >/dev/null
 bash "$here/setup-postgres.sh"
 MONO_REGISTRY_PATH=${MONO_REGISTRY_PATH:-$here/registry} bash "$here/odbc-drivers-registry.sh"
