@@ -98,6 +98,24 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub StartNeedsAFolderAndAnAltitude()
+        Fresh("t_refuse")
+        OnUiThread(Sub()
+                       Dim f = Started()
+                       Dim answering = Answer(DialogResult.OK)
+                       f.VPRepert.Text = ""
+                       f.DémarrerToolStripMenuItem.PerformClick()
+                       f.VPRepert.Text = DB.Db.I_RepIni & "x" : f.Altitude.Text = ""
+                       f.DémarrerToolStripMenuItem.PerformClick()
+                       answering.Stop()
+                       Assert.Equal({VP2SQL.Module1.trad_2_fr, VP2SQL.Module1.trad_3_fr}, Messages)
+                       Assert.False(VP2SQL.Module1.Running)
+                       Assert.True(f.DémarrerToolStripMenuItem.Enabled)
+                       Assert.False(f.Timer2.Enabled)
+                   End Sub)
+    End Sub
+
+    <Fact>
     Public Sub StopTurnsTheLedOrange()
         Fresh("t_stop")
         OnUiThread(Sub()
