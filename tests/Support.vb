@@ -97,6 +97,13 @@ Public Module Support
         Return MainWindow()
     End Function
 
+    ''' <summary>Chargement > Démarrer, answering Yes when the program asks to create its tables.</summary>
+    Public Sub StartLoading(f As VP2SQL.formexe)
+        Dim answering = Answer(DialogResult.Yes)
+        f.DémarrerToolStripMenuItem.PerformClick()
+        answering.Stop()
+    End Sub
+
     ''' <summary>The archive folder of the current start.</summary>
     Public Function Wlk(name As String) As String
         Return IO.Path.Combine(DB.Db.I_RepIni, name)
