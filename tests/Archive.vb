@@ -6,6 +6,7 @@
 Public Class Archive
     Public Class Rec
         Public Minutes As Short
+        Public Interval As Byte = 5         ' minutes
         Public OutTemp As Short = 500       ' tenths of °F
         Public Hum As Short = 800           ' tenths of %
         Public Bar As Short = 29920         ' thousandths of inHg
@@ -16,9 +17,9 @@ Public Class Archive
         Public UV As Byte = 10              ' tenths
     End Class
 
-    ''' <summary>A day of records every 5 minutes from 00:05.</summary>
-    Public Shared Function Day(count As Integer) As Rec()
-        Return Enumerable.Range(1, count).Select(Function(i) New Rec With {.Minutes = CShort(i * 5)}).ToArray()
+    ''' <summary>A day of records every interval minutes (5 by default) from the first interval.</summary>
+    Public Shared Function Day(count As Integer, Optional interval As Byte = 5) As Rec()
+        Return Enumerable.Range(1, count).Select(Function(i) New Rec With {.Minutes = CShort(i * interval), .Interval = interval}).ToArray()
     End Function
 
     ''' <summary>days(d) holds the interval records of day d (1 to 31).</summary>
@@ -36,7 +37,7 @@ Public Class Archive
                 w.Write(CByte(2)) : w.Write(New Byte(86) {})
                 w.Write(CByte(3)) : w.Write(New Byte(86) {})
                 For Each r In days(d)
-                    w.Write(New Byte() {1, 5, 0, 0}) : w.Write(r.Minutes)
+                    w.Write(New Byte() {1, r.Interval, 0, 0}) : w.Write(r.Minutes)
                     w.Write(r.OutTemp) : w.Write(r.OutTemp) : w.Write(r.OutTemp) : w.Write(CShort(700))
                     w.Write(r.Bar) : w.Write(r.Hum) : w.Write(CShort(450)) : w.Write(r.Rain) : w.Write(CShort(0))
                     w.Write(r.Wind) : w.Write(r.Wind) : w.Write(r.WindDir) : w.Write(r.WindDir) : w.Write(CShort(1))

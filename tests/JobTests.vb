@@ -18,11 +18,14 @@ Public Class JobTests
                        DB.Db.TriggerHeat = 15 : DB.Db.TriggerCool = 22
                        f.Sauve_ini()
                        DB.Db.I_host = "dbhost" : DB.Db.I_table = "t_other" : VP2SQL.Module1.I_lang = "es"
+                       DB.Db.I_pw = "s3cret"
                        VP2SQL.My.MyProject.Forms.ParamDB.Ecrit_DB()
+                       Assert.DoesNotContain("s3cret", IO.File.ReadAllText(VP2SQL.Module1.METEO_DB))
 
                        f.VPRepert.Text = "" : f.Altitude.Text = "" : f.UTC.Checked = False
                        f.AutomatiqueToolStripMenuItem.Checked = False
-                       DB.Db.I_host = "" : DB.Db.I_table = "" : VP2SQL.Module1.I_lang = "fr"
+                       DB.Db.I_host = "" : DB.Db.I_table = "" : VP2SQL.Module1.I_lang = "fr" : DB.Db.I_pw = ""
+                       DB.Db.TriggerHeat = 20 : DB.Db.TriggerCool = 25
                        CallPrivate(f, "Lit_Ini")
                        f.Lit_DB()
 
@@ -32,6 +35,8 @@ Public Class JobTests
                        Assert.True(f.AutomatiqueToolStripMenuItem.Checked)
                        Assert.Equal(15.0F, DB.Db.TriggerHeat)
                        Assert.Equal(22.0F, DB.Db.TriggerCool)
+                       Assert.Equal({15D, 22D}, {f.Heating.Value, f.Cooling.Value})
+                       Assert.Equal("s3cret", DB.Db.I_pw)
                        Assert.Equal("dbhost", DB.Db.I_host)
                        Assert.Equal("t_other", DB.Db.I_table)
                        Assert.Equal("es", VP2SQL.Module1.I_lang)
@@ -64,7 +69,9 @@ Public Class JobTests
                        answering.Stop()
                        Assert.False(p.Visible)
                        Dim lines = IO.File.ReadAllLines(VP2SQL.Module1.METEO_DB)
-                       Assert.Equal({"localhost", "5432", "PostgreSQL Unicode", "meteo", "meteo", "meteo", "t_dialog"}, lines.Skip(1).Take(7))
+                       Assert.Equal({"localhost", "5432", "PostgreSQL Unicode", "meteo"}, lines.Skip(1).Take(4))
+                       Assert.NotEqual("meteo", lines(5))
+                       Assert.Equal({"meteo", "t_dialog"}, lines.Skip(6).Take(2))
                    End Sub)
     End Sub
 
@@ -91,9 +98,18 @@ Public Class JobTests
 
                        Archive.Write(Wlk("2026-12.wlk"), Days(1, 4))
                        CallPrivate(f, "Timer2_Tick", f.Timer2, EventArgs.Empty)
-                       answering.Stop()
                        Assert.Equal(10L, Scalar("select count(*) from t_load"))
                        Assert.Equal("202612010020", f.VPLastDBRecTZ.Text)
+
+                       ' a pass with the database gone is skipped, and the next one catches up
+                       Archive.Write(Wlk("2026-12.wlk"), Days(1, 5))
+                       DB.Db.I_port = "1" : DB.Db.DéConnexion_DB()
+                       CallPrivate(f, "Timer2_Tick", f.Timer2, EventArgs.Empty)
+                       Assert.True(f.Timer2.Enabled)
+                       DB.Db.I_port = "5432"
+                       CallPrivate(f, "Timer2_Tick", f.Timer2, EventArgs.Empty)
+                       answering.Stop()
+                       Assert.Equal(11L, Scalar("select count(*) from t_load"))
                    End Sub)
     End Sub
 
@@ -112,6 +128,25 @@ Public Class JobTests
                        Assert.False(VP2SQL.Module1.Running)
                        Assert.True(f.DémarrerToolStripMenuItem.Enabled)
                        Assert.False(f.Timer2.Enabled)
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub StartStaysStoppedWithoutItsTablesOrTheDatabase()
+        Fresh("t_notable")
+        OnUiThread(Sub()
+                       Dim f = Started()
+                       Dim answering = Answer(DialogResult.No)
+                       f.DémarrerToolStripMenuItem.PerformClick()
+                       Assert.False(VP2SQL.Module1.Running)
+                       Assert.False(f.Timer2.Enabled)
+                       ' the database out of reach at start-up
+                       DB.Db.I_port = "1" : DB.Db.hasrun = False
+                       DB.Db.DéConnexion_DB()
+                       f.DémarrerToolStripMenuItem.PerformClick()
+                       answering.Stop()
+                       Assert.False(VP2SQL.Module1.Running)
+                       Assert.Contains(Messages, Function(m) m.StartsWith("Connection KO"))
                    End Sub)
     End Sub
 
@@ -152,15 +187,21 @@ Public Class JobTests
                        MainWindow()
                        answering.Stop()
                        Assert.Equal(VP2SQL.Module1.trad_1_fr, Messages.Single())
+                       ' A second later the dialog opens on the window's own thread.
+                       Dim shown = False
+                       Dim closing As New Windows.Forms.Timer With {.Interval = 50}
+                       AddHandler closing.Tick, Sub()
+                                                    Dim p = VP2SQL.My.MyProject.Forms.ParamDB
+                                                    If p.Visible Then shown = True : p.Close()
+                                                End Sub
+                       closing.Start()
+                       For i = 1 To 10
+                           If shown Then Exit For
+                           Settle()
+                       Next
+                       closing.Stop()
+                       Assert.True(shown)
                    End Sub)
-        Dim dialog As Form = Nothing
-        For i = 1 To 100
-            dialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) TypeOf x Is VP2SQL.ParamDB AndAlso x.Visible)
-            If dialog IsNot Nothing Then Exit For
-            Threading.Thread.Sleep(50)
-        Next
-        Assert.NotNull(dialog)
-        dialog.Invoke(Sub() dialog.Close())
     End Sub
 
     <Fact>
@@ -237,13 +278,14 @@ Public Class JobTests
                        Dim f = Started()
                        Dim log = VP2SQL.Module1.METEO_REPERT & "/DATA2SQL.LOG"
                        Dim answering = Answer(DialogResult.Cancel)
-                       Assert.Throws(Of OperationCanceledException)(Sub() f.EffaceToolStripMenuItem.PerformClick())
+                       f.EffaceToolStripMenuItem.PerformClick()
                        Assert.True(IO.File.Exists(log))
                        answering.Stop()
                        answering = Answer(DialogResult.OK)
                        f.EffaceToolStripMenuItem.PerformClick()
-                       answering.Stop()
                        Assert.False(IO.File.Exists(log))
+                       f.EffaceToolStripMenuItem.PerformClick()
+                       answering.Stop()
                    End Sub)
     End Sub
 End Class

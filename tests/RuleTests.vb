@@ -7,6 +7,7 @@ Public Class RuleTests
                        Dim answering = Answer(DialogResult.Yes)
                        DB.Db.Connexion_DB()
                        Assert.True(DB.Db.NouvelleTable())
+                       Assert.True(DB.Db.Reader.IsClosed)
                        answering.Stop()
                    End Sub)
     End Sub
@@ -18,6 +19,7 @@ Public Class RuleTests
         r.outsideTemp = temp : r.hiOutsideTemp = temp : r.lowOutsideTemp = temp : r.outsideHum = hum
         r.insideTemp = 20 : r.insideHum = 50 : r.windSpeed = wind : r.rain = rain
         r.sealevelpressure = 1013.2F : r.archiveInterval = 12 : r.vp2 = True
+        r.outheatindex = temp : r.lowTHSW = temp : r.soil1temperature = temp : r.soil1moisture = hum
         Return r
     End Function
 
@@ -31,9 +33,13 @@ Public Class RuleTests
     <Fact>
     Public Sub DerivedValuesTakeTheirBranches()
         NewTable("t_calc")
-        ' mild and humid: no wind chill, no heat index; heating degree days below 18 °C
-        Dim r = Calculated(Record(202612011200UL, 8, 80, wind:=3))
+        ' mild and humid: no wind chill, no heat index; heating degree days below 18 °C; hot inside
+        Dim r = Record(202612011200UL, 8, 80, wind:=3)
+        r.insideTemp = 30 : r.insideHum = 60
+        r = Calculated(r)
+        Assert.True(DB.Db.Reader.IsClosed)
         Assert.Equal(4.8F, r.prose, 1)
+        Assert.Equal(38.8F, r.inheatindex, 1)
         Assert.Equal(8.0F, r.windchill)
         Assert.Equal(8.0F, r.outheatindex)
         Assert.Equal((18 - 8) / 12.0F / 24, r.degdaysheating, 4)
@@ -82,7 +88,7 @@ Public Class RuleTests
     End Sub
 
     <Theory>
-    <InlineData(24580, 0.8F)>
+    <InlineData(24580, 0.4F)>
     <InlineData(12290, 2.0F)>
     <InlineData(8197, 1.0F)>
     <InlineData(4100, 1.0F)>
@@ -114,6 +120,18 @@ Public Class RuleTests
         Assert.Equal(200.0, at("solarradiation", 25))
         Assert.Equal(90.0, at("winddir", 30))
         Assert.Equal(45.0, at("winddir", 5))
+    End Sub
+
+    <Fact>
+    Public Sub ReadingTakesEveryRecordOfALongDay()
+        Fresh("t_long")
+        Archive.Write(Wlk("2026-12.wlk"), New Dictionary(Of Integer, Archive.Rec()) From {{1, Archive.Day(320, interval:=1)}, {2, Archive.Day(2)}})
+        OnUiThread(Sub()
+                       Dim f = Started()
+                       StartLoading(f)
+                   End Sub)
+        Assert.Equal(322L, Scalar("select count(*) from t_long"))
+        Assert.Equal(202612020010L, Scalar("select max(recdatetz) from t_long"))
     End Sub
 
     <Fact>
@@ -149,6 +167,13 @@ Public Class RuleTests
         Assert.Equal(4.0, CDbl(Scalar("select t_out_mini from minimaxit_minmax")))
         Assert.Equal(12.0, CDbl(Scalar("select t_out_maxi from minimaxit_minmax")))
         Assert.Equal(202612010015L, Scalar("select recdatetz_t_out_maxi from minimaxit_minmax"))
+        Assert.Equal(4.0, CDbl(Scalar("select lowthsw from minimaxit_minmax")))
+        Assert.Equal(90.0, CDbl(Scalar("select soil1moisture_maxi from minimaxit_minmax")))
+        ' a restart carries on from the day's stored extremes
+        DB.MinMax.CurrentRecord = Nothing
+        Assert.True(DB.Db.recup_minmax())
+        minmax(Record(202612010020UL, 8, 80))
+        Assert.Equal({4.0, 12.0}, {CDbl(Scalar("select heat_mini from minimaxit_minmax")), CDbl(Scalar("select heat_maxi from minimaxit_minmax"))})
         minmax(Record(202612020005UL, 9, 80))
         Assert.Equal(2L, Scalar("select count(*) from minimaxit_minmax"))
     End Sub
@@ -163,6 +188,7 @@ Public Class RuleTests
         Assert.Equal(1000.0F, DB.Db.Barom(DB.Db.Prel(1000, 100), 100), 2)
         Assert.Equal(1796085000UL, DB.Db.Dat2TsTZ("202612010030"))
         Assert.Equal("202612010030", DB.Db.TimestampToDate(1796085000UL))
+        Assert.Equal(1, VP2SQL.Module1.HeureEte(1796085000UI))
     End Sub
 
     <Fact>

@@ -21,10 +21,9 @@ Partial Module Module1
     Public I_VERSION As String = "1.0.0.10"
     Public nb As Short
     ''' <summary>
-    ''' Indexed by calendar year, then 0 for the summer-time start and 1 for its end. A year above
-    ''' 2022 throws IndexOutOfRangeException.
+    ''' Indexed by calendar year, then 0 for the summer-time start and 1 for its end.
     ''' </summary>
-    Public annees(2022, 1) As UInteger '1998
+    Public annees(9999, 1) As UInteger '1998
 
     Public Function HeureEte(ByVal timestamp As UInteger) As Integer
         Dim dOrigineUTC, dRecord As DateTime

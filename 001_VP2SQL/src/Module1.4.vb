@@ -17,10 +17,10 @@ Module Module1
     Public METEO_DB As System.String = METEO_REPERT & "\VP2SQL.DB"
     Public METEO_LOG As System.String = METEO_REPERT & "\DATA2SQL.LOG"
     ''' <summary>
-    ''' Indexed by calendar year, 0 to 2022. Column 0 holds the start of that year's summer range
+    ''' Indexed by calendar year, 0 to 9999. Column 0 holds the start of that year's summer range
     ''' and column 1 holds its end, both in epoch seconds as read by HeureEte.
     ''' </summary>
-    Public annees(2022, 1) As UInteger
+    Public annees(9999, 1) As UInteger
     Public Running As Boolean
     Public nb As Short
     Public erreur As Boolean
@@ -120,7 +120,7 @@ Module Module1
         ' annees.
         Dim date2 As DateTime = dtDateTime.AddSeconds(timestamp)
         ' Both bounds are inclusive. A year whose two columns were never set stays at zero, so it
-        ' gives 1 for every timestamp except 0. A year above 2022 throws IndexOutOfRangeException.
+        ' gives 1 for every timestamp except 0.
         If timestamp >= annees(date2.Year, 0) And timestamp <= annees(date2.Year, 1) Then
             h = 2
         End If

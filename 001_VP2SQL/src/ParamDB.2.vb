@@ -83,7 +83,7 @@ Public Class ParamDB
         PrintLine(1, DB.Db.I_port)
         PrintLine(1, DB.Db.I_drv)
         PrintLine(1, DB.Db.I_user)
-        PrintLine(1, DB.Db.I_pw)
+        PrintLine(1, DB.Db.Protege(DB.Db.I_pw))
         PrintLine(1, DB.Db.I_db)
         PrintLine(1, DB.Db.I_table)
         PrintLine(1, DB.Db.I_type_acces)
@@ -113,7 +113,7 @@ Public Class ParamDB
             DB.Db.I_port = LineInput(1)
             DB.Db.I_drv = LineInput(1)
             DB.Db.I_user = LineInput(1)
-            DB.Db.I_pw = LineInput(1)
+            DB.Db.I_pw = DB.Db.Deprotege(LineInput(1))
             DB.Db.I_db = LineInput(1)
             DB.Db.I_table = LineInput(1)
             DB.Db.I_type_acces = CBool(LineInput(1))
@@ -192,7 +192,9 @@ Public Class ParamDB
             If System.Environment.Is64BitProcess Then
                 l = Nothing
                 Key = "SOFTWARE\Wow6432Node\ODBC\ODBCINST.INI\ODBC Drivers"
-                l = Registry.LocalMachine.OpenSubKey(Key).GetValueNames
+                Using cle As RegistryKey = Registry.LocalMachine.OpenSubKey(Key)
+                    l = cle.GetValueNames
+                End Using
                 For Each sKey As String In l
                     driver.Items.Add(sKey)
                 Next
@@ -202,7 +204,9 @@ Public Class ParamDB
 
         ' In a 32-bit process, Windows redirects this key to the 32-bit view.
         Key = "SOFTWARE\ODBC\ODBCINST.INI\ODBC Drivers"
-        l = Registry.LocalMachine.OpenSubKey(Key).GetValueNames
+        Using cle As RegistryKey = Registry.LocalMachine.OpenSubKey(Key)
+            l = cle.GetValueNames
+        End Using
 
         For Each sKey As String In l
             driver.Items.Add(sKey)

@@ -13,6 +13,7 @@ Public Class ParamDB
     ByVal szDescription As String, ByVal cbDescriptionMax As Short, _
     ByRef pcbDescription As Short) As Short
     Private Declare Function SQLAllocEnv Lib "ODBC32.DLL" (ByRef env As Integer) As Short
+    Private Declare Function SQLFreeEnv Lib "ODBC32.DLL" (ByVal env As Integer) As Short
     Private Const SQL_SUCCESS = 0
     Private Const SQL_FETCH_NEXT = 1
 
@@ -112,7 +113,7 @@ Public Class ParamDB
         PrintLine(1, DB.db.I_port)
         PrintLine(1, DB.db.I_drv)
         PrintLine(1, DB.db.I_user)
-        PrintLine(1, DB.db.I_pw)
+        PrintLine(1, DB.db.Protege(DB.db.I_pw))
         PrintLine(1, DB.db.I_db)
         PrintLine(1, DB.db.I_table)
         PrintLine(1, DB.db.I_type_acces)
@@ -143,7 +144,7 @@ Public Class ParamDB
             DB.db.I_port = LineInput(1)
             DB.db.I_drv = LineInput(1)
             DB.db.I_user = LineInput(1)
-            DB.db.I_pw = LineInput(1)
+            DB.db.I_pw = DB.db.Deprotege(LineInput(1))
             DB.db.I_db = LineInput(1)
             DB.db.I_table = LineInput(1)
             DB.db.I_type_acces = LineInput(1)
@@ -266,15 +267,18 @@ Public Class ParamDB
                  lenDsn, DrvDescription, _
                  1024, lenDrvDescription)
                 DrvDescription = DrvDescription.Substring(0, lenDrvDescription)
-                If Not DSN = Space(lenDsn) Then
-                    iDSN = iDSN + 1
-                    ListDSN.Items.Add(DSN)
+                If sRet = SQL_SUCCESS AndAlso Not DSN = Space(lenDsn) Then
                     DSN = DSN.Substring(0, lenDsn)
+                    ListDSN.Items.Add(DSN)
+                    ' Descriptions share the list's 0-based index.
+                    ReDim Preserve ListDrvDSN(iDSN)
                     ListDrvDSN(iDSN) = DrvDescription
+                    iDSN = iDSN + 1
                 End If
             Loop
         Catch ex As Exception
         End Try
+        SQLFreeEnv(env)
 
 
     End Sub
@@ -286,7 +290,9 @@ Public Class ParamDB
         regkeydrivers = "SOFTWARE\ODBC\ODBCINST.INI\ODBC Drivers"
         ' In a 64-bit process this key lists the 64-bit drivers. The Wow6432Node key below lists
         ' the 32-bit ones, so the same name can appear twice.
-        drivers = Registry.LocalMachine.OpenSubKey(regkeydrivers).GetValueNames
+        Using cle As RegistryKey = Registry.LocalMachine.OpenSubKey(regkeydrivers)
+            drivers = cle.GetValueNames
+        End Using
 
         'On ajoute tous les drivers dans la listbox
         For Each pilote As String In drivers
@@ -299,7 +305,9 @@ Public Class ParamDB
                 drivers = Nothing
                 regkeydrivers = "SOFTWARE\Wow6432Node\ODBC\ODBCINST.INI\ODBC Drivers"
                 'Récup de la liste
-                drivers = Registry.LocalMachine.OpenSubKey(regkeydrivers).GetValueNames
+                Using cle As RegistryKey = Registry.LocalMachine.OpenSubKey(regkeydrivers)
+                    drivers = cle.GetValueNames
+                End Using
                 For Each pilote As String In drivers
                     Me.driver.Items.Add(pilote)
                 Next

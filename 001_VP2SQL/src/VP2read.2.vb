@@ -95,8 +95,8 @@ Public Class VP2read
         <VBFixedArray(15)> Public idCode() As Char
         Public totalRecords As Integer
         ''' <summary>
-        ''' VBFixedArray(32) and the ReDim in Lit_Header give 33 entries, so dayIndex(j + 1) stays
-        ''' in range when j is 31.
+        ''' VBFixedArray(32) and the ReDim in Lit_Header give 33 entries, so dayIndex(zz + 1) stays
+        ''' in range when zz is 31.
         ''' </summary>
         <VBFixedArray(32)> Public dayIndex() As _DAYINDEX
     End Structure
@@ -193,7 +193,8 @@ Public Class VP2read
     ''' through a copy at METEO_COPY.
     ''' </summary>
     Public Shared Sub Cherche_Fichier()
-        DB.Db.Connexion_DB()
+        ' With the database out of reach this pass is skipped; the next one tries again.
+        If Not DB.Db.Connexion_DB() Then Return
         DB.Db.TstampInit = DB.Db.GetRecTs.Tstamp
         DB.Db.RecdateTZInit = DB.Db.GetRecTs.Recdatetz
         DB.Db.LastDBTstamp = DB.Db.TstampInit
@@ -294,8 +295,8 @@ Public Class VP2read
                 My.Computer.FileSystem.CopyFile(DB.Db.I_fichier, Module1.METEO_COPY, True)
             Catch ex As Exception
                 DB.Db.Log(vbCrLf & Module1.trad_22 & LastNomFich & "    " & DB.Db.LastDBRecdate & " " & Now.TimeOfDay.ToString)
-                binreader.Close()
-                F_S.Dispose()
+                If Not IsNothing(binreader) Then binreader.Close()
+                If Not IsNothing(F_S) Then F_S.Dispose()
                 My.Computer.FileSystem.DeleteFile(Module1.METEO_COPY)
                 My.Computer.FileSystem.CopyFile(DB.Db.I_fichier, Module1.METEO_COPY, True)
             End Try
@@ -383,7 +384,7 @@ Public Class VP2read
         For j As Integer = 0 To 31                  ''--Jours
             Try
                 headerblock.dayIndex(j).recordsInDay = binreader.ReadUInt16
-                headerblock.dayIndex(j + 1).startPos = binreader.ReadInt16
+                headerblock.dayIndex(j).startPos = binreader.ReadInt16
                 headerblock.dayIndex(j).reserved2 = binreader.ReadUInt16
 
                 Dim ddj As DateTime = New DateTime(CInt(année), Mois, j, 0, 0, 0)
@@ -422,18 +423,18 @@ Public Class VP2read
                 If .dataType = 2 Then
                     .reserved = binreader.ReadByte
                     .dataSpan = binreader.ReadInt16
-                    .hiOutTemp = DB.Db.F2C(binreader.ReadInt16)
-                    .lowOutTemp = DB.Db.F2C(binreader.ReadInt16)
-                    .hiInTemp = DB.Db.F2C(binreader.ReadInt16)
-                    .lowInTemp = DB.Db.F2C(binreader.ReadInt16)
-                    .avgOutTemp = DB.Db.F2C(binreader.ReadInt16)
-                    .avgInTemp = DB.Db.F2C(binreader.ReadInt16)
-                    .hiChill = DB.Db.F2C(binreader.ReadInt16)
-                    .lowChill = DB.Db.F2C(binreader.ReadInt16)
-                    .hiDew = DB.Db.F2C(binreader.ReadInt16)
-                    .lowDew = DB.Db.F2C(binreader.ReadInt16)
-                    .avgChill = DB.Db.F2C(binreader.ReadInt16)
-                    .avgDew = DB.Db.F2C(binreader.ReadInt16)
+                    .hiOutTemp = DB.Db.F2C(binreader.ReadInt16 / 10.0)
+                    .lowOutTemp = DB.Db.F2C(binreader.ReadInt16 / 10.0)
+                    .hiInTemp = DB.Db.F2C(binreader.ReadInt16 / 10.0)
+                    .lowInTemp = DB.Db.F2C(binreader.ReadInt16 / 10.0)
+                    .avgOutTemp = DB.Db.F2C(binreader.ReadInt16 / 10.0)
+                    .avgInTemp = DB.Db.F2C(binreader.ReadInt16 / 10.0)
+                    .hiChill = DB.Db.F2C(binreader.ReadInt16 / 10.0)
+                    .lowChill = DB.Db.F2C(binreader.ReadInt16 / 10.0)
+                    .hiDew = DB.Db.F2C(binreader.ReadInt16 / 10.0)
+                    .lowDew = DB.Db.F2C(binreader.ReadInt16 / 10.0)
+                    .avgChill = DB.Db.F2C(binreader.ReadInt16 / 10.0)
+                    .avgDew = DB.Db.F2C(binreader.ReadInt16 / 10.0)
                     .hiOutHum = binreader.ReadInt16 ''*10
                     .lowOutHum = binreader.ReadInt16 ''*10
                     .hiInHum = binreader.ReadInt16 ''*10
@@ -529,7 +530,7 @@ Public Class VP2read
 
     ''' <summary>
     ''' Reads interval records 1 to nbDataRec - 2 of day zz, 88 bytes each, and passes each one to
-    ''' Calculs as soon as it is decoded. DataRecord is resized to 301 entries for every day, so
+    ''' Calculs as soon as it is decoded. DataRecord is resized to the day's count for every day, so
     ''' values from an earlier day never serve as fallbacks. Index 0 stays empty, and fallbacks look
     ''' back only when index &gt; 1.
     ''' </summary>
@@ -545,7 +546,7 @@ Public Class VP2read
         interval = 0
 
         Try
-            ReDim DataRecord(300)
+            ReDim DataRecord(nbDataRec)
             For index As Integer = 1 To nbDataRec - 2
                 Debug.Print(headerblock.dayIndex(zz + 1).TstampJour.ToString)
                 With DataRecord(index)
@@ -789,7 +790,7 @@ Public Class VP2read
         Select Case LaPluie
             Case Is >= 24576  ''tip 600
                 coeffPluie = 0.1
-                Return CSng(Math.Round((LaPluie - &H5FFC) * coeffPluie, 1))
+                Return CSng(Math.Round((LaPluie - &H6000) * coeffPluie, 1))
             Case Is >= 12288  ''tip 1000
                 coeffPluie = 1.0
                 Return CSng(Math.Round((LaPluie - &H3000) * coeffPluie, 1))
@@ -922,10 +923,9 @@ Public Class VP2read
                 If headerblock.dayIndex(i).recordsInDay <> 0 Then
                     If headerblock.dayIndex(i).TstampJour < TStampDayInit Then
 
-                        Dim daybin As Byte() = binreader.ReadBytes(88 + (headerblock.dayIndex(i).recordsInDay - 2) * 212)
+                        ' The day's two summaries and its interval records, 88 bytes each.
+                        Dim daybin As Byte() = binreader.ReadBytes(headerblock.dayIndex(i).recordsInDay * 88)
                         DB.Db.Log("Nb rec" & i & " erreur  ts jour " & headerblock.dayIndex(i + 1).TstampJour & "init " & TStampDayInit & vbCr)
-                        binreader.Close()
-                        F_S.Dispose()
                     Else
                         Dim recordsInDay As UInt16 = headerblock.dayIndex(i).recordsInDay
                         ' Lit_DailySummary1 consumes the two 88-byte summary blocks that start the

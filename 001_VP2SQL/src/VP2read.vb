@@ -309,18 +309,18 @@ Public Class VP2read
             Else
                 dailysummary1.reserved = binreader.ReadByte
                 dailysummary1.dataSpan = binreader.ReadInt16
-                dailysummary1.hiOutTemp = F2C(binreader.ReadInt16)
-                dailysummary1.lowOutTemp = F2C(binreader.ReadInt16)
-                dailysummary1.hiInTemp = F2C(binreader.ReadInt16)
-                dailysummary1.lowInTemp = F2C(binreader.ReadInt16)
-                dailysummary1.avgOutTemp = F2C(binreader.ReadInt16)
-                dailysummary1.avgInTemp = F2C(binreader.ReadInt16)
-                dailysummary1.hiChill = F2C(binreader.ReadInt16)
-                dailysummary1.lowChill = F2C(binreader.ReadInt16)
-                dailysummary1.hiDew = F2C(binreader.ReadInt16)
-                dailysummary1.lowDew = F2C(binreader.ReadInt16)
-                dailysummary1.avgChill = F2C(binreader.ReadInt16)
-                dailysummary1.avgDew = F2C(binreader.ReadInt16)
+                dailysummary1.hiOutTemp = F2C(binreader.ReadInt16 / 10)
+                dailysummary1.lowOutTemp = F2C(binreader.ReadInt16 / 10)
+                dailysummary1.hiInTemp = F2C(binreader.ReadInt16 / 10)
+                dailysummary1.lowInTemp = F2C(binreader.ReadInt16 / 10)
+                dailysummary1.avgOutTemp = F2C(binreader.ReadInt16 / 10)
+                dailysummary1.avgInTemp = F2C(binreader.ReadInt16 / 10)
+                dailysummary1.hiChill = F2C(binreader.ReadInt16 / 10)
+                dailysummary1.lowChill = F2C(binreader.ReadInt16 / 10)
+                dailysummary1.hiDew = F2C(binreader.ReadInt16 / 10)
+                dailysummary1.lowDew = F2C(binreader.ReadInt16 / 10)
+                dailysummary1.avgChill = F2C(binreader.ReadInt16 / 10)
+                dailysummary1.avgDew = F2C(binreader.ReadInt16 / 10)
 
                 dailysummary1.hiOutHum = binreader.ReadInt16
                 dailysummary1.lowOutHum = binreader.ReadInt16
@@ -435,8 +435,8 @@ Public Class VP2read
                         .iconFlags = binreader.ReadByte
                         .moreFlags = binreader.ReadByte
                         packedtime = CULng(binreader.ReadInt16)
-                        .packedTime = CDec(headerblock.dayIndex(zz).TstampJour) + CDec(Sum_Packtime)
                         Sum_Packtime = CDec(packedtime) * 60   'toutes les minutes
+                        .packedTime = CDec(headerblock.dayIndex(zz).TstampJour) + CDec(Sum_Packtime)
                         .recdate = Ts2Dat(.packedTime)
                         .recdateTZ = Ts2DatTZ(.packedTime)
                         D2 = binreader.ReadInt16 'On réserve le tempextérieur
@@ -490,6 +490,9 @@ Public Class VP2read
                         .hiRainRate = (Pluie(D2)) / 12.7
                         .windSpeed = binreader.ReadInt16
                         .hiWindSpeed = binreader.ReadInt16
+                        ' The scaling is applied once, as the record is read; raw 25 becomes 4.
+                        .windSpeed = .windSpeed * 0.16
+                        .hiWindSpeed = .hiWindSpeed * 0.16
                         Winddir = binreader.ReadByte
                         .hiWindDirection = binreader.ReadByte
                         .numWindSamples = binreader.ReadInt16
@@ -634,9 +637,6 @@ suivant:
                         recup_minmax()
                     End If
                     DataRecordLive = .packedTime
-                    ' The scaling is applied in place on the stored record; raw 25 becomes 4.
-                    .windSpeed = .windSpeed * 0.16
-                    .hiWindSpeed = .hiWindSpeed * 0.16
                     .ch1temperature = F2C(.extraTemp(0))
                     .ch1humidity = .extraHum(0)
                     .ch2temperature = F2C(.extraTemp(1))
@@ -794,10 +794,9 @@ suivant:
                         lit_DailySummary1(I)
                         lit_DATARECORD(NB_REC, I)
                     Else
-                        Dim blocks As Byte() = binreader.ReadBytes(88 + ((headerblock.dayIndex(I).recordsInDay - 2) * 212))
+                        ' The day's two summaries and its interval records, 88 bytes each.
+                        Dim blocks As Byte() = binreader.ReadBytes(headerblock.dayIndex(I).recordsInDay * 88)
                         log("Nb rec" & I & " erreur  ts jour " & headerblock.dayIndex(I + 1).TstampJour & "init " & TStampDayInit & vbCr)
-                        binreader.Close()
-                        F_S.Dispose()
                     End If
                 End If
             Next

@@ -57,6 +57,8 @@ Public Class formexe
         End Try
         VPRepert.Text = DB.Db.I_RepIni
         Altitude.Text = CStr(DB.Db.Altitude)
+        Heating.Value = DB.Db.TriggerHeat
+        Cooling.Value = DB.Db.TriggerCool
         ' In WL mode this replaces the thresholds just read with F2C(65).
         WLLoad(I_WL)
         WL.Checked = I_WL
@@ -108,7 +110,11 @@ Public Class formexe
             Sauve_ini()
             Running = IsRunning(True)
             StatusLed.Image = My.Resources.led_vert
-            DB.Db.TestTS1()
+            ' Without the database or its tables (the user declined them) there is nowhere to load.
+            If Not DB.Db.TestTS1() Then
+                Arret()
+                Exit Sub
+            End If
             ' Timer2 is stopped around the immediate search so no tick runs during it. Restarting
             ' afterwards puts the next poll a full interval later.
             Timer2.Enabled = False
@@ -150,9 +156,14 @@ Public Class formexe
             FileOpen(1, METEO_INI, OpenMode.Output)
         Catch e As Exception
             FileClose(1)
+            ' Quitte_prog saves again: a second failure only returns, once the user was told.
+            Static enEchec As Boolean
+            If enEchec Then Exit Sub
+            enEchec = True
             Dim rep As MsgBoxResult = MsgBox(trad_4 + vbCr + e.ToString, vbCritical, trad_err)
             DB.Db.Log(trad_4 + vbCr + e.ToString)
             Quitte_prog()
+            Exit Sub
         End Try
 
         ' Line order must match Lit_Ini.
@@ -188,7 +199,7 @@ Public Class formexe
             DB.Db.I_port = LineInput(1)
             DB.Db.I_drv = LineInput(1)
             DB.Db.I_user = LineInput(1)
-            DB.Db.I_pw = LineInput(1)
+            DB.Db.I_pw = DB.Db.Deprotege(LineInput(1))
             DB.Db.I_db = LineInput(1)
             DB.Db.I_table = LineInput(1)
             DB.Db.I_type_acces = LineInput(1)
@@ -264,6 +275,7 @@ Public Class formexe
             ' Load has returned.
             If app_init Then
                 Tx1 = New System.Timers.Timer()
+                Tx1.SynchronizingObject = Me
                 Tx1.Enabled = True
                 Tx1.Interval = 1000
                 Tx1.Start()
@@ -425,17 +437,18 @@ Public Class formexe
     End Sub
 
     Private Sub AProposToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AProposToolStripMenuItem.Click
+        Dim appinfo As String
+        appinfo = "Application: " + vbCrLf
+        ' Without a network deployment there is no version to show, and the box still opens.
         Try
-            Dim appinfo As String
-            appinfo = "Application: " + vbCrLf
             appinfo = appinfo + "Version: " + My.Application.Deployment.CurrentVersion.ToString + vbCrLf
-            appinfo = appinfo + "Path: " + Application.StartupPath.ToString + vbCrLf
-            appinfo = appinfo + "Company: " + Application.CompanyName + vbCrLf
-            appinfo = appinfo + "Product: " + Application.ProductName + vbCrLf
-            MessageBox.Show(appinfo)
         Catch ex As Exception
 
         End Try
+        appinfo = appinfo + "Path: " + Application.StartupPath.ToString + vbCrLf
+        appinfo = appinfo + "Company: " + Application.CompanyName + vbCrLf
+        appinfo = appinfo + "Product: " + Application.ProductName + vbCrLf
+        MessageBox.Show(appinfo)
     End Sub
 
     Private Sub AutomatiqueToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AutomatiqueToolStripMenuItem.Click
@@ -519,8 +532,12 @@ Public Class formexe
 
     Private Sub EffaceToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EffaceToolStripMenuItem.Click
         ' AllDialogs asks for confirmation and sends the file to the Recycle Bin. Cancelling the
-        ' dialog throws OperationCanceledException.
-        My.Computer.FileSystem.DeleteFile(METEO_REPERT & "\DATA2SQL.LOG", FileIO.UIOption.AllDialogs, FileIO.RecycleOption.SendToRecycleBin)
+        ' dialog, or a log that is not there, leaves things as they are.
+        Try
+            My.Computer.FileSystem.DeleteFile(METEO_REPERT & "\DATA2SQL.LOG", FileIO.UIOption.AllDialogs, FileIO.RecycleOption.SendToRecycleBin)
+        Catch ex As OperationCanceledException
+        Catch ex As IO.FileNotFoundException
+        End Try
     End Sub
 
     ''' <summary>
@@ -770,6 +787,8 @@ Public Class formexe
     Private Sub LogEF_CheckedChanged(sender As Object, e As EventArgs) Handles LogEF.CheckedChanged
         If LogEF.CheckState = CheckState.Checked Then
             LogDet = True
+        Else
+            LogDet = False
         End If
     End Sub
 

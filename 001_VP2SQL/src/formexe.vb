@@ -177,9 +177,14 @@ Partial Friend Class formexe
             FileOpen(1, METEO_INI, OpenMode.Output)
         Catch ex As Exception
             FileClose(1)
+            ' quitte_prog saves again: a second failure only returns, once the user was told.
+            Static enEchec As Boolean
+            If enEchec Then Exit Sub
+            enEchec = True
             Dim result As MsgBoxResult = MsgBox("Enregistrement INI" & Chr(13) & ex.ToString, MsgBoxStyle.Critical, "Erreur")
             DB.db.log("Enregistrement INI" & Chr(13) & ex.ToString)
             quitte_prog()
+            Exit Sub
         End Try
 
         ' OpenMode.Output truncates the file. These eight lines must stay in the order Lit_Ini
@@ -204,7 +209,6 @@ Partial Friend Class formexe
         Catch ex As Exception
             FileClose(1)  'si erreur fermeture tous fichiers
             dbOK = False        'base métadonnées inexistante
-            System.Windows.Forms.Form.ActiveForm.ShowDialog(Me)
             Exit Sub
         End Try
         Dim Y_VERSION As String
@@ -216,7 +220,7 @@ Partial Friend Class formexe
             DB.db.I_port = LineInput(1)
             DB.db.I_drv = LineInput(1)
             DB.db.I_user = LineInput(1)
-            DB.db.I_pw = LineInput(1)
+            DB.db.I_pw = DB.db.Deprotege(LineInput(1))
             DB.db.I_db = LineInput(1)
             DB.db.I_table = LineInput(1)
             DB.db.I_type_acces = LineInput(1)
@@ -316,6 +320,7 @@ Partial Friend Class formexe
             ' On first use, the connection dialog is opened one second later from tx1, after Load
             ' has returned.
             tx1 = New Timers.Timer
+            tx1.SynchronizingObject = Me
             tx1.Enabled = (True)
             tx1.Interval = (1000.0!)
             tx1.Start()
@@ -485,16 +490,17 @@ Partial Friend Class formexe
     End Sub
 
     Private Sub AProposToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles AProposToolStripMenuItem.Click
+        Dim Msg As String = "Application: " & Chr(13) & Chr(10)
+        ' Without a network deployment there is no version to show, and the box still opens.
         Try
-            Dim Msg As String = "Application: " & Chr(13) & Chr(10)
             Msg += "Version: " & My.Application.Deployment.CurrentVersion.ToString() & vbCrLf
-            Msg += "Path: " & Application.StartupPath.ToString() & vbCrLf
-            Msg += "Company: " & Application.CompanyName & vbCrLf
-            Msg += "Product: " & Application.ProductName & vbCrLf
-            MessageBox.Show(Msg)
         Catch ex As Exception
 
         End Try
+        Msg += "Path: " & Application.StartupPath.ToString() & vbCrLf
+        Msg += "Company: " & Application.CompanyName & vbCrLf
+        Msg += "Product: " & Application.ProductName & vbCrLf
+        MessageBox.Show(Msg)
 
     End Sub
 
@@ -584,9 +590,13 @@ Partial Friend Class formexe
     End Sub
 
     Private Sub EffaceToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EffaceToolStripMenuItem.Click
-        ' Asks for confirmation and sends the file to the Recycle Bin. Cancelling throws
-        ' OperationCanceledException.
-        My.Computer.FileSystem.DeleteFile(METEO_REPERT & "\DATA2SQL.LOG", Microsoft.VisualBasic.FileIO.UIOption.AllDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+        ' Asks for confirmation and sends the file to the Recycle Bin. Cancelling, or a log that
+        ' is not there, leaves things as they are.
+        Try
+            My.Computer.FileSystem.DeleteFile(METEO_REPERT & "\DATA2SQL.LOG", Microsoft.VisualBasic.FileIO.UIOption.AllDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+        Catch ex As OperationCanceledException
+        Catch ex As IO.FileNotFoundException
+        End Try
     End Sub
 
     Private Sub VPRepert_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles VPRepert.TextChanged
@@ -660,7 +670,7 @@ Partial Friend Class formexe
             Else
                 System.Diagnostics.Process.GetCurrentProcess.Kill()
             End If
-            DBwait.Close()
+            DBwait.Stop()
         End While
         DB.db.retry = False
         Return True
@@ -699,9 +709,10 @@ Partial Friend Class formexe
     End Sub
 
     Private Sub LogEF_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles LogEF.CheckedChanged
-        ' Unchecking does not clear LogDet. Detailed logging stays on until restart.
         If LogEF.CheckState = CheckState.Checked Then
             LogDet = True
+        Else
+            LogDet = False
         End If
     End Sub
     Private Sub Timer2_Tick(sender As System.Object, e As System.EventArgs) Handles Timer2.Tick

@@ -254,12 +254,12 @@ Public Module MinMax
 			SondeMin(11).RecDate = CULng(Reader("RecDate_soil1moisture_mini"))
 			SondeMin(11).RecDateTZ = CULng(Reader("RecDatetz_soil1moisture_mini"))
 			SondeMin(11).Tstamp = CULng(Reader("tstamp_soil1moisture_mini"))
-			SondeMax(11).ValSonde = CULng(Reader("soil1moisture_maxi"))
+			SondeMax(11).ValSonde = CSng(Reader("soil1moisture_maxi"))
 			SondeMax(11).RecDate = CULng(Reader("RecDate_soil1moisture_maxi"))
 			SondeMax(11).RecDateTZ = CULng(Reader("RecDatetz_soil1moisture_maxi"))
 			SondeMax(11).Tstamp = CULng(Reader("tstamp_soil1moisture_maxi"))
 
-			SondeMin(12).ValSonde = CULng(Reader("soil2moisture_mini"))
+			SondeMin(12).ValSonde = CSng(Reader("soil2moisture_mini"))
 			SondeMin(12).RecDate = CULng(Reader("RecDate_soil2moisture_mini"))
 			SondeMin(12).RecDateTZ = CULng(Reader("RecDatetz_soil2moisture_mini"))
 			SondeMin(12).Tstamp = CULng(Reader("tstamp_soil2moisture_mini"))
@@ -282,12 +282,12 @@ Public Module MinMax
 			SondeMax(14).RecDateTZ = CULng(Reader("RecDatetz_vent_maxi"))
 			SondeMax(14).Tstamp = CULng(Reader("tstamp_vent_maxi"))
 
-			SondeMax(15).ValSonde = CULng(Reader("gust_maxi"))
+			SondeMax(15).ValSonde = CSng(Reader("gust_maxi"))
 			SondeMax(15).RecDate = CULng(Reader("RecDate_gust_maxi"))
 			SondeMax(15).RecDateTZ = CULng(Reader("RecDatetz_gust_maxi"))
 			SondeMax(15).Tstamp = CULng(Reader("tstamp_gust_maxi"))
 
-			SondeMax(16).ValSonde = CULng(Reader("uv_maxi"))
+			SondeMax(16).ValSonde = CSng(Reader("uv_maxi"))
 			SondeMax(16).RecDate = CULng(Reader("RecDate_uv_maxi"))
 			SondeMax(16).RecDateTZ = CULng(Reader("RecDatetz_uv_maxi"))
 			SondeMax(16).Tstamp = CULng(Reader("tstamp_uv_maxi"))
@@ -297,17 +297,18 @@ Public Module MinMax
 			SondeMax(17).RecDateTZ = CULng(Reader("RecDatetz_solarrad_maxi"))
 			SondeMax(17).Tstamp = CULng(Reader("tstamp_solarrad_maxi"))
 
-			SondeMin(23).ValSonde = CSng(Reader("heat_mini"))
-			SondeMin(23).RecDate = CULng(Reader("RecDate_heat_mini"))
-			SondeMin(23).RecDateTZ = CULng(Reader("RecDatetz_heat_mini"))
-			SondeMin(23).Tstamp = CULng(Reader("tstamp_heat_mini"))
-			SondeMax(23).ValSonde = CSng(Reader("heat_maxi"))
-			SondeMax(23).RecDate = CULng(Reader("RecDate_heat_maxi"))
-			SondeMax(23).RecDateTZ = CULng(Reader("RecDatetz_heat_maxi"))
-			SondeMax(23).Tstamp = CULng(Reader("tstamp_heat_maxi"))
+			SondeMin(26).ValSonde = CSng(Reader("heat_mini"))
+			SondeMin(26).RecDate = CULng(Reader("RecDate_heat_mini"))
+			SondeMin(26).RecDateTZ = CULng(Reader("RecDatetz_heat_mini"))
+			SondeMin(26).Tstamp = CULng(Reader("tstamp_heat_mini"))
+			SondeMax(26).ValSonde = CSng(Reader("heat_maxi"))
+			SondeMax(26).RecDate = CULng(Reader("RecDate_heat_maxi"))
+			SondeMax(26).RecDateTZ = CULng(Reader("RecDatetz_heat_maxi"))
+			SondeMax(26).Tstamp = CULng(Reader("tstamp_heat_maxi"))
 
 			Reader.Close()
 		Catch ex As Exception
+			Reader.Close()
 		End Try
 
 		' Get_MinMax must run after loading so that CurrentRecord.Tstamp matches the restored row.
@@ -386,16 +387,16 @@ Public Module MinMax
 				Init_Sonde(CSng(WeatherDatabase.DataRecord.prose), 6)
 				Init_Sonde(CSng(WeatherDatabase.DataRecord.sealevelpressure), 7)
 				Init_Sonde(WeatherDatabase.DataRecord.soil1temperature, 8)
-				Init_Sonde(WeatherDatabase.DataRecord.soil1moisture, 9)
-				Init_Sonde(WeatherDatabase.DataRecord.soil2temperature, 10)
-				Init_Sonde(WeatherDatabase.DataRecord.soil2moisture, 11)
-				Init_Sonde(WeatherDatabase.DataRecord.soil3temperature, 12)
+				Init_Sonde(WeatherDatabase.DataRecord.soil1moisture, 11)
+				Init_Sonde(WeatherDatabase.DataRecord.soil2temperature, 9)
+				Init_Sonde(WeatherDatabase.DataRecord.soil2moisture, 12)
+				Init_Sonde(WeatherDatabase.DataRecord.soil3temperature, 10)
 				Init_Sonde(WeatherDatabase.DataRecord.soil3moisture, 13)
 				Init_Sonde(WeatherDatabase.DataRecord.windSpeed, 14)
 				Init_Sonde(WeatherDatabase.DataRecord.hiWindSpeed, 15)
 				Init_Sonde(WeatherDatabase.DataRecord.hiUV, 16)
 				Init_Sonde(WeatherDatabase.DataRecord.hisolarRad, 17)
-				Init_Sonde(WeatherDatabase.DataRecord.solarRad, 17)
+				Init_Sonde(WeatherDatabase.DataRecord.solarRad, 18)
 				Init_Sonde(WeatherDatabase.DataRecord.rain, 18)
 				Init_Sonde(WeatherDatabase.DataRecord.UV, 19)
 				Init_Sonde(WeatherDatabase.DataRecord.ET, 20)
@@ -421,10 +422,10 @@ Public Module MinMax
 				traite_Sonde(CSng(WeatherDatabase.DataRecord.prose), 6)
 				traite_Sonde(CSng(WeatherDatabase.DataRecord.sealevelpressure), 7)
 				traite_Sonde(WeatherDatabase.DataRecord.soil1temperature, 8)
-				traite_Sonde(WeatherDatabase.DataRecord.soil1moisture, 9)
-				traite_Sonde(WeatherDatabase.DataRecord.soil2temperature, 10)
-				traite_Sonde(WeatherDatabase.DataRecord.soil2moisture, 11)
-				traite_Sonde(WeatherDatabase.DataRecord.soil3temperature, 12)
+				traite_Sonde(WeatherDatabase.DataRecord.soil1moisture, 11)
+				traite_Sonde(WeatherDatabase.DataRecord.soil2temperature, 9)
+				traite_Sonde(WeatherDatabase.DataRecord.soil2moisture, 12)
+				traite_Sonde(WeatherDatabase.DataRecord.soil3temperature, 10)
 				traite_Sonde(WeatherDatabase.DataRecord.soil3moisture, 13)
 				traite_Sonde(WeatherDatabase.DataRecord.windSpeed, 14)
 				traite_Sonde(WeatherDatabase.DataRecord.hiWindSpeed, 15)
@@ -476,14 +477,14 @@ Public Module MinMax
 		Try
 			cmd = New OdbcCommand(reqq, WeatherDatabase._connection)
 			cmd.ExecuteNonQuery()
-        Catch ex1 As System.Data.SqlClient.SqlException
+        Catch ex1 As OdbcException
             Dim sb As New StringBuilder
             For i As Integer = 0 To ex1.Errors.Count - 1
                 sb.Append("Index #" & i.ToString() & vbCrLf & _
                 "Message: " & ex1.Errors(i).Message & vbCrLf & _
-                "LineNumber: " & ex1.Errors(i).LineNumber & vbCrLf & _
+                "SQLState: " & ex1.Errors(i).SQLState & vbCrLf & _
                 "Source: " & ex1.Errors(i).Source & vbCrLf & _
-                "Procedure: " & ex1.Errors(i).Procedure & vbCrLf)
+                "NativeError: " & ex1.Errors(i).NativeError & vbCrLf)
             Next
             WeatherDatabase.Log("Erreur SQL : minimaxi" & WeatherDatabase.I_table & sb.ToString())
             Try
@@ -491,7 +492,7 @@ Public Module MinMax
 					Call WeatherDatabase.Connexion_DB()
 				End If
 				Dim reqy1 As String
-                reqy1 = "DELETE FOM MiniMaxi" & WeatherDatabase.I_table & " WHERE Tstamp = " & CurrentRecord.Tstamp & " ;"
+                reqy1 = "DELETE FROM MiniMaxi" & WeatherDatabase.I_table & " WHERE Tstamp = " & CurrentRecord.Tstamp & " ;"
                 cmd = New OdbcCommand(reqy1, WeatherDatabase._connection)
                 cmd.ExecuteNonQuery()
                 cmd = New OdbcCommand(reqq, WeatherDatabase._connection)
@@ -677,9 +678,9 @@ Public Module MinMax
 			& " ,recdate_heat_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(26).RecDate) _
 			& " ,recdateTZ_heat_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(26).RecDateTZ) _
 			& " ,hithsw = " & WeatherDatabase.FormatOneDecimal(SondeMax(27).ValSonde) _
-			& " ,lowthsw = " & WeatherDatabase.FormatOneDecimal(SondeMax(28).ValSonde) _
+			& " ,lowthsw = " & WeatherDatabase.FormatOneDecimal(SondeMin(28).ValSonde) _
 			& " ,hithw = " & WeatherDatabase.FormatOneDecimal(SondeMax(29).ValSonde) _
-			& " ,lowthw = " & WeatherDatabase.FormatOneDecimal(SondeMax(30).ValSonde) _
+			& " ,lowthw = " & WeatherDatabase.FormatOneDecimal(SondeMin(30).ValSonde) _
 			& " ,UV_Dose_jour = " & WeatherDatabase.FormatOneDecimal(SondeJour(19).ValSonde) _
 			& " ,SolarRad_Jour = " & WeatherDatabase.FormatOneDecimal(SondeAvg(17).ValSonde) _
 			& " ,ET_jour = " & WeatherDatabase.FormatFourDecimals(SondeJour(20).ValSonde) _
@@ -703,8 +704,8 @@ Public Module MinMax
 			If WeatherDatabase._connection.State = ConnectionState.Closed Then
 				Return False
 			End If
-			cmd.ExecuteNonQuery()
 			Try
+				cmd.ExecuteNonQuery()
 				' The statement is retried after re-selecting the database only for drivers whose
 				' name starts with "My".
 				If WeatherDatabase.I_drv.Substring(0, 2) = "My" Then
@@ -772,7 +773,7 @@ Public Module MinMax
             ' The current reading's value is added on top of the stored sum. For example, a stored
             ' windrun sum of 12.5 plus a current windrun of 0.3 gives 12.8.
             SondeJour(25).ValSonde = CSng(Reader(10)) + CSng(WeatherDatabase.DataRecord.windrun)
-            SondeJour(21).ValSonde = CSng(Reader(11)) + CSng(WeatherDatabase.DataRecord.rain)
+            SondeJour(18).ValSonde = CSng(Reader(11)) + CSng(WeatherDatabase.DataRecord.rain)
             SondeJour(23).ValSonde = CSng(Reader(12)) + CSng(WeatherDatabase.DataRecord.degdaysheating)
             SondeJour(24).ValSonde = CSng(Reader(13)) + CSng(WeatherDatabase.DataRecord.degdayscooling)
             SondeAvg(17).ValSonde = CSng(Reader(14))
@@ -782,6 +783,7 @@ Public Module MinMax
         Catch ex As Exception
             WeatherDatabase.Log("calc_avg" & ex.ToString)
         End Try
+        If Not IsNothing(Reader) Then Reader.Close()
 
         Return True
 
@@ -816,6 +818,8 @@ Public Module MinMax
 			Reader.Close()
 
 		Catch ex As Exception
+			If Not IsNothing(Reader) Then Reader.Close()
+			Return False
 		End Try
 
 		Return True

@@ -85,6 +85,7 @@ Public Class MySunCalc
         'Equation of time (minutes)
         EOT = (C + R) * 4
 
+        Return True
     End Function
 
     ''' <summary>
@@ -235,8 +236,8 @@ Public Class MySunCalc
 
 
         Try
-            Solarrad_Avg = Math.Round(total_radiation / (Db.DataRecord.archiveInterval * 24), 2).ToString().Replace(",", ".")
-            energy_day = Math.Round(((solar_energy / 1000) / 24), 2).ToString().Replace(",", ".")
+            Solarrad_Avg = Math.Round(total_radiation / (Db.DataRecord.archiveInterval * 24), 2)
+            energy_day = Math.Round(((solar_energy / 1000) / 24), 2)
 
         Catch exp As Exception
             Dim saddr As String = "ff"

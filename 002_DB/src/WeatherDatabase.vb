@@ -206,6 +206,22 @@ Public Class Db
         Nv_Valeur = Replace(Nv_Valeur, ".", ",")
         Return Nv_Valeur
     End Function
+    ''' <summary>
+    ''' The password as VP2SQL.DB keeps it: protected for the current user (DPAPI), in base 64.
+    ''' </summary>
+    Public Shared Function Protege(ByVal pw As String) As String
+        Return Convert.ToBase64String(ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(If(pw, "")), Nothing, DataProtectionScope.CurrentUser))
+    End Function
+    ''' <summary>
+    ''' Reads back what Protege wrote; a line an earlier version wrote in clear is taken as it stands.
+    ''' </summary>
+    Public Shared Function Deprotege(ByVal ligne As String) As String
+        Try
+            Return System.Text.Encoding.UTF8.GetString(ProtectedData.Unprotect(Convert.FromBase64String(ligne), Nothing, DataProtectionScope.CurrentUser))
+        Catch ex As Exception
+            Return ligne
+        End Try
+    End Function
     Public Shared Function scharge_DB() As Boolean
         Dim DbloRequete As String
         Dim msg As System.Text.StringBuilder
@@ -318,9 +334,8 @@ Public Class Db
             Return True
         Catch ex As Exception
             Err = ex
-            ' The first start-up failure retries the same connection once, then logs and clears
-            ' _connection. Later code that reads _connection.State needs a new Connexion_DB call
-            ' first.
+            ' The first start-up failure retries the same connection once, then logs and replaces
+            ' _connection with a new, closed one.
             If Not running And Not hasrun Then
                 Try
                     _connection.Open()
@@ -339,7 +354,7 @@ Public Class Db
                 loggedConnection.Remove("PWD")
                 Log(Now.ToString & "Connection KO, paramètres invalides" & vbCr & loggedConnection.ConnectionString & vbCr & Err.ToString)
                 Dim result As MsgBoxResult = MsgBox("Connection KO, paramètres invalides" & vbCr & _connection.ConnectionString & vbCr & Err.ToString, MsgBoxStyle.Information, "OK")
-                _connection = Nothing
+                _connection = New OdbcConnection
             ElseIf Not hasrun Then
                 Dim result As MsgBoxResult = MsgBox("Il n'y a pas d'accès à la base de données au démarrage." & vbCr & " Veuillez corriger le problème", MsgBoxStyle.RetryCancel, "OK")
                 ' The RetryCancel result is not acted on: running is cleared whichever button is
@@ -446,6 +461,7 @@ Public Class Db
                     Return True
                 End If
             End While
+            Reader.Close()
 
         Catch ex As Exception
         End Try
@@ -504,6 +520,7 @@ Public Class Db
         Catch ex As Exception
 
             result = MsgBox("La table existe mais est sans doute vide" & vbCr & "Voulez-vous la détruire ?", MsgBoxStyle.YesNo, "Erreur")
+            If result = MsgBoxResult.No Then Return False
             dropRequete = "drop table " & I_table & ";"
             DbloRequete_ = "drop table MiniMaxi" & I_table & ";"
             Try
@@ -540,7 +557,7 @@ Public Class Db
                 cmd.ExecuteNonQuery()
 
             Catch ex4 As Exception
-                Return False
+                ' Drop errors are ignored: the table may be gone, or made by the statement above.
             End Try
 
         End Try
@@ -585,7 +602,7 @@ Public Class Db
                 cmd.ExecuteNonQuery()
                 If I_drv.Substring(0, 2) = "My" Then
                     loRequetes = " USE " & I_db
-                    cmd = New OdbcCommand(DbloRequete_, _connection)
+                    cmd = New OdbcCommand(loRequetes, _connection)
                     cmd.ExecuteNonQuery()
                 End If
                 cmd = New OdbcCommand(dbloRequete, _connection)
@@ -653,6 +670,7 @@ Public Class Db
                 Old_datarecord.degdaysheatingdaily = Reader("degdaysheatingdaily")
 
             Catch ex As Exception
+                Reader.Close()
                 Return False
             End Try
         End While
@@ -702,6 +720,7 @@ Public Class Db
                     Reader.Close()
                     Return True
                 End If
+                Reader.Close()
 
             Catch ex As Exception
             End Try
@@ -741,6 +760,7 @@ Public Class Db
             Return Rain24
 
         Catch ex As Exception
+            If Not IsNothing(Reader) Then Reader.Close()
             Return 0
         End Try
     End Function
@@ -758,13 +778,14 @@ Public Class Db
             Reader.Close()
 
         Catch ex As Exception
+            If Not IsNothing(Reader) Then Reader.Close()
             Return 0
         End Try
     End Function
     Public Shared Function LastOutdoorTemp() As Single
         Dim DbloRequete As String
         Try
-            DbloRequete = "select outdoortemperature from " & I_table & " where tstamp >= " & DataRecordLive & " order by 1 asc limit 1;"
+            DbloRequete = "select outdoortemperature from " & I_table & " where tstamp >= " & DataRecordLive & " order by tstamp desc limit 1;"
             cmd = New OdbcCommand(DbloRequete, _connection)
             Reader = cmd.ExecuteReader
             Reader.Read()
@@ -772,6 +793,7 @@ Public Class Db
             Reader.Close()
 
         Catch ex As Exception
+            If Not IsNothing(Reader) Then Reader.Close()
             Return 0
         End Try
     End Function
@@ -797,8 +819,10 @@ Public Class Db
 
                 Reader.Read()
                 Reader("table_name").ToString()
+                Reader.Close()
 
             Catch ex As Exception
+                Reader.Close()
                 If Not NouvelleTable() Then
                     Return False
                 End If
@@ -823,6 +847,7 @@ Public Class Db
                 If Last_DB_DATA() Then : Return True : End If
             End If
         Catch ex As Exception
+            If Not IsNothing(Reader) Then Reader.Close()
         End Try
         Return True
 
@@ -864,6 +889,7 @@ Public Class Db
         Catch ex As System.Exception
             Dim Err As System.Exception
             Err = ex
+            If Not IsNothing(Reader) Then Reader.Close()
             Return True
         End Try
 
@@ -943,6 +969,7 @@ Public Class Db
             DataRecord.daily_solarrad = Reader(0)
         Catch ex As Exception
         End Try
+        If Not IsNothing(Reader) Then Reader.Close()
         Return True
     End Function
     Public Shared Function Calcul_standards() As Boolean
@@ -1021,7 +1048,7 @@ Public Class Db
 
             DataRecord.inheatindex = DataRecord.insideTemp
             If DataRecord.insideTemp > 25 And DataRecord.insideHum > 40 Then
-                DataRecord.inheatindex = Humidex(DataRecord.insideTemp, DataRecord.prose)
+                DataRecord.inheatindex = Humidex(DataRecord.insideTemp, DataRecord.insidedewpoint)
             End If
 
             DataRecord.pressaltitude = PressAltitude(DataRecord.barometer)
