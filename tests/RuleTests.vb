@@ -176,6 +176,17 @@ Public Class RuleTests
         Assert.Equal({4.0, 12.0}, {CDbl(Scalar("select heat_mini from minimaxit_minmax")), CDbl(Scalar("select heat_maxi from minimaxit_minmax"))})
         minmax(Record(202612020005UL, 9, 80))
         Assert.Equal(2L, Scalar("select count(*) from minimaxit_minmax"))
+        ' an update the database refuses (no dew point) is reported, not thrown
+        OnUiThread(Sub()
+                       Dim answering = Answer(DialogResult.OK)
+                       Dim r = Record(202612030005UL, 9, 80)
+                       r.prose = Single.NaN
+                       DB.Db.DataRecord = r
+                       Assert.False(DB.Db.Traite_MinMax())
+                       answering.Stop()
+                   End Sub)
+        Assert.True(DB.Db.HS)
+        DB.Db.HS = False
     End Sub
 
     <Fact>

@@ -557,7 +557,7 @@ Public Class Db
                 cmd.ExecuteNonQuery()
 
             Catch ex4 As Exception
-                ' Drop errors are ignored: the table may be gone, or made by the statement above.
+                ' Ignored: MiniMaxi may be gone already, and the data table may stand from above.
             End Try
 
         End Try
