@@ -7,7 +7,7 @@ Public Module MinMax
 
     ''' <summary>
     ''' One tracked extreme: its value plus the reading time as a packed timestamp, a UTC date and a
-    ''' local date. The two dates are derived from the timestamp through WeatherDatabase.
+    ''' local date. The two dates are derived from the timestamp through Db.
     ''' </summary>
     Public Structure _SONDE
         Public ValSonde As Single
@@ -61,13 +61,13 @@ Public Module MinMax
         ' Seeds minimum, maximum, average and daily value with the same reading and the reading's
         ' time, so at the start of a day the first reading is both the minimum and the maximum.
         SondeMin(i).ValSonde = Value
-        SondeMin(i).Tstamp = WeatherDatabase.DataRecord.packedTime
-        SondeMin(i).RecDate = WeatherDatabase.TimestampToDate(SondeMin(i).Tstamp)
-		SondeMin(i).RecDateTZ = WeatherDatabase.TimestampToLocalDate(SondeMin(i).Tstamp)
+        SondeMin(i).Tstamp = Db.DataRecord.packedTime
+        SondeMin(i).RecDate = Db.TimestampToDate(SondeMin(i).Tstamp)
+		SondeMin(i).RecDateTZ = Db.TimestampToLocalDate(SondeMin(i).Tstamp)
         SondeMax(i).ValSonde = Value
-		SondeMax(i).Tstamp = WeatherDatabase.DataRecord.packedTime
-        SondeMax(i).RecDate = WeatherDatabase.TimestampToDate(SondeMax(i).Tstamp)
-		SondeMax(i).RecDateTZ = WeatherDatabase.TimestampToLocalDate(SondeMax(i).Tstamp)
+		SondeMax(i).Tstamp = Db.DataRecord.packedTime
+        SondeMax(i).RecDate = Db.TimestampToDate(SondeMax(i).Tstamp)
+		SondeMax(i).RecDateTZ = Db.TimestampToLocalDate(SondeMax(i).Tstamp)
         SondeAvg(i).ValSonde = Value
         SondeJour(i).ValSonde = Value
 
@@ -84,23 +84,23 @@ Public Module MinMax
 		' against any positive reading.
 		If SondeMin(i).Tstamp = 0 Then
 			SondeMin(i).ValSonde = Value
-			SondeMin(i).Tstamp = WeatherDatabase.DataRecord.packedTime
-			SondeMin(i).RecDate = WeatherDatabase.TimestampToDate(SondeMin(i).Tstamp)
-			SondeMin(i).RecDateTZ = WeatherDatabase.TimestampToLocalDate(SondeMin(i).Tstamp)
+			SondeMin(i).Tstamp = Db.DataRecord.packedTime
+			SondeMin(i).RecDate = Db.TimestampToDate(SondeMin(i).Tstamp)
+			SondeMin(i).RecDateTZ = Db.TimestampToLocalDate(SondeMin(i).Tstamp)
 		End If
         'traite Min
         If Value <= SondeMin(i).ValSonde Then
             SondeMin(i).ValSonde = Value
-			SondeMin(i).Tstamp = WeatherDatabase.DataRecord.packedTime
-            SondeMin(i).RecDate = WeatherDatabase.TimestampToDate(SondeMin(i).Tstamp)
-			SondeMin(i).RecDateTZ = WeatherDatabase.TimestampToLocalDate(SondeMin(i).Tstamp)
+			SondeMin(i).Tstamp = Db.DataRecord.packedTime
+            SondeMin(i).RecDate = Db.TimestampToDate(SondeMin(i).Tstamp)
+			SondeMin(i).RecDateTZ = Db.TimestampToLocalDate(SondeMin(i).Tstamp)
         End If
         'traite Max
         If Value >= SondeMax(i).ValSonde Then
             SondeMax(i).ValSonde = Value
-			SondeMax(i).Tstamp = WeatherDatabase.DataRecord.packedTime
-            SondeMax(i).RecDate = WeatherDatabase.TimestampToDate(SondeMax(i).Tstamp)
-			SondeMax(i).RecDateTZ = WeatherDatabase.TimestampToLocalDate(SondeMax(i).Tstamp)
+			SondeMax(i).Tstamp = Db.DataRecord.packedTime
+            SondeMax(i).RecDate = Db.TimestampToDate(SondeMax(i).Tstamp)
+			SondeMax(i).RecDateTZ = Db.TimestampToLocalDate(SondeMax(i).Tstamp)
         End If
         SondeAvg(i).ValSonde = Value
         SondeJour(i).ValSonde = Value
@@ -113,7 +113,7 @@ Public Module MinMax
 	Public Function recup_minmax() As Boolean
 		Dim req As String
 		Try
-		If WeatherDatabase._connection.State = ConnectionState.Closed Then Return False
+		If Db._connection.State = ConnectionState.Closed Then Return False
 		' Column 1 is tstamp, so "order by 1 desc limit 1" reads only the newest row. The driver
 		' must accept the LIMIT clause.
 		req = "select tstamp,recdateutc,recdatetz , t_in_mini,TStamp_t_in_mini  ,recdate_t_in_mini ,recdateTZ_t_in_mini," _
@@ -145,9 +145,9 @@ Public Module MinMax
 		 & "heat_mini,TStamp_heat_mini,recdate_heat_mini,recdateTZ_heat_mini," _
 		 & "heat_maxi,TStamp_heat_maxi,recdate_heat_maxi,recdateTZ_heat_maxi," _
 		 & "UV_Dose_jour,SolarRad_Jour,ET_jour,WindRun_Jour,DegDayHeat_Jour,DegDayCool_Jour" _
-		 & " from minimaxi" & WeatherDatabase.I_table & " order by 1 desc limit 1"
-		If WeatherDatabase._connection.State = ConnectionState.Closed Then Return False
-		cmd = New OdbcCommand(req, WeatherDatabase._connection)
+		 & " from minimaxi" & Db.I_table & " order by 1 desc limit 1"
+		If Db._connection.State = ConnectionState.Closed Then Return False
+		cmd = New OdbcCommand(req, Db._connection)
 		Reader = cmd.ExecuteReader()
 		' A ReDim without Preserve allocates 31 zeroed slots (0 to 30). Slots that are not loaded
 		' below keep value 0 and Tstamp 0, which traite_Sonde treats as unseeded.
@@ -318,7 +318,7 @@ Public Module MinMax
 		End If
 
 	Catch ex As Exception
-		WeatherDatabase.Log("recup_minmax" & vbCr & ex.ToString & vbCr)
+		Db.Log("recup_minmax" & vbCr & ex.ToString & vbCr)
 	End Try
 		' Reached even after the outer catch has logged an exception, so a failed restore that did
 		' not close the connection still reports True.
@@ -333,7 +333,7 @@ Public Module MinMax
     Public Function Charge_MinMax() As Boolean
         Dim Jx As String
 
-        If WeatherDatabase._connection.State = ConnectionState.Closed Then Return False
+        If Db._connection.State = ConnectionState.Closed Then Return False
         '*********************************************************
         'On charge 
         '********************************************************
@@ -353,7 +353,7 @@ Public Module MinMax
 			' On the same day, Preserve grows the arrays to 41 slots and keeps the values loaded
 			' by recup_minmax. A plain ReDim would wipe the day's minima and maxima. CalcAvg later
 			' shrinks SondeJour and SondeAvg back to 31 slots.
-			If Jx = WeatherDatabase.DataRecord.recdateTZ.ToString.Substring(0, 8) Then
+			If Jx = Db.DataRecord.recdateTZ.ToString.Substring(0, 8) Then
 				ReDim Preserve Sonde(40)
 				ReDim Preserve SondeMin(40)
 				ReDim Preserve SondeMax(40)
@@ -363,7 +363,7 @@ Public Module MinMax
 			' Both sides are fixed-width eight-digit strings, so comparing them as strings orders
 			' them the same way as comparing days. A stored day later than the reading's day falls
 			' through to the Else branch, just like the same day.
-			If Jx < WeatherDatabase.DataRecord.recdateTZ.ToString.Substring(0, 8) Then
+			If Jx < Db.DataRecord.recdateTZ.ToString.Substring(0, 8) Then
 				ReDim Sonde(40)
 				ReDim SondeMin(40)
 				ReDim SondeMax(40)
@@ -372,79 +372,79 @@ Public Module MinMax
 				' CurrentRecord must be stamped before InsertMinMax, because the insert uses it as
 				' the key of the new row. CalcAvg and UpdateMinMax later select and update by this
 				' same Tstamp.
-				CurrentRecord.Tstamp = WeatherDatabase.DataRecord.packedTime
-				CurrentRecord.RecDate = WeatherDatabase.TimestampToDate(CurrentRecord.Tstamp)
-				CurrentRecord.RecDateTZ = WeatherDatabase.TimestampToLocalDate(CurrentRecord.Tstamp)
+				CurrentRecord.Tstamp = Db.DataRecord.packedTime
+				CurrentRecord.RecDate = Db.TimestampToDate(CurrentRecord.Tstamp)
+				CurrentRecord.RecDateTZ = Db.TimestampToLocalDate(CurrentRecord.Tstamp)
 				' The inserted row holds only its key columns. UpdateMinMax below fills in every
 				' other column of the same row.
 				InsertMinMax()
 
-				Init_Sonde(WeatherDatabase.DataRecord.insideTemp, 1)
-				Init_Sonde(WeatherDatabase.DataRecord.outsideTemp, 2)
-				Init_Sonde(CSng(WeatherDatabase.DataRecord.insideHum), 3)
-				Init_Sonde(CSng(WeatherDatabase.DataRecord.outsideHum), 4)
-				Init_Sonde(CSng(WeatherDatabase.DataRecord.windchill), 5)
-				Init_Sonde(CSng(WeatherDatabase.DataRecord.prose), 6)
-				Init_Sonde(CSng(WeatherDatabase.DataRecord.sealevelpressure), 7)
-				Init_Sonde(WeatherDatabase.DataRecord.soil1temperature, 8)
-				Init_Sonde(WeatherDatabase.DataRecord.soil1moisture, 11)
-				Init_Sonde(WeatherDatabase.DataRecord.soil2temperature, 9)
-				Init_Sonde(WeatherDatabase.DataRecord.soil2moisture, 12)
-				Init_Sonde(WeatherDatabase.DataRecord.soil3temperature, 10)
-				Init_Sonde(WeatherDatabase.DataRecord.soil3moisture, 13)
-				Init_Sonde(WeatherDatabase.DataRecord.windSpeed, 14)
-				Init_Sonde(WeatherDatabase.DataRecord.hiWindSpeed, 15)
-				Init_Sonde(WeatherDatabase.DataRecord.hiUV, 16)
-				Init_Sonde(WeatherDatabase.DataRecord.hisolarRad, 17)
-				Init_Sonde(WeatherDatabase.DataRecord.solarRad, 18)
-				Init_Sonde(WeatherDatabase.DataRecord.rain, 18)
-				Init_Sonde(WeatherDatabase.DataRecord.UV, 19)
-				Init_Sonde(WeatherDatabase.DataRecord.ET, 20)
-				Init_Sonde(WeatherDatabase.DataRecord.hiUV, 21)
-				Init_Sonde(WeatherDatabase.DataRecord.degdaysheating, 22)
-				Init_Sonde(WeatherDatabase.DataRecord.degdayscooling, 23)
-				Init_Sonde(WeatherDatabase.DataRecord.windrun, 24)
-				Init_Sonde(WeatherDatabase.DataRecord.outheatindex, 26)
-				Init_Sonde(WeatherDatabase.DataRecord.hiTHSW, 27)
-				Init_Sonde(WeatherDatabase.DataRecord.lowTHSW, 28)
-				Init_Sonde(WeatherDatabase.DataRecord.hiTHW, 29)
-				Init_Sonde(WeatherDatabase.DataRecord.lowTHW, 30)
+				Init_Sonde(Db.DataRecord.insideTemp, 1)
+				Init_Sonde(Db.DataRecord.outsideTemp, 2)
+				Init_Sonde(Db.DataRecord.insideHum, 3)
+				Init_Sonde(Db.DataRecord.outsideHum, 4)
+				Init_Sonde(Db.DataRecord.windchill, 5)
+				Init_Sonde(Db.DataRecord.prose, 6)
+				Init_Sonde(Db.DataRecord.sealevelpressure, 7)
+				Init_Sonde(Db.DataRecord.soil1temperature, 8)
+				Init_Sonde(Db.DataRecord.soil1moisture, 11)
+				Init_Sonde(Db.DataRecord.soil2temperature, 9)
+				Init_Sonde(Db.DataRecord.soil2moisture, 12)
+				Init_Sonde(Db.DataRecord.soil3temperature, 10)
+				Init_Sonde(Db.DataRecord.soil3moisture, 13)
+				Init_Sonde(Db.DataRecord.windSpeed, 14)
+				Init_Sonde(Db.DataRecord.hiWindSpeed, 15)
+				Init_Sonde(Db.DataRecord.hiUV, 16)
+				Init_Sonde(Db.DataRecord.hisolarRad, 17)
+				Init_Sonde(Db.DataRecord.solarRad, 18)
+				Init_Sonde(Db.DataRecord.rain, 18)
+				Init_Sonde(Db.DataRecord.UV, 19)
+				Init_Sonde(Db.DataRecord.ET, 20)
+				Init_Sonde(Db.DataRecord.hiUV, 21)
+				Init_Sonde(Db.DataRecord.degdaysheating, 22)
+				Init_Sonde(Db.DataRecord.degdayscooling, 23)
+				Init_Sonde(Db.DataRecord.windrun, 24)
+				Init_Sonde(Db.DataRecord.outheatindex, 26)
+				Init_Sonde(Db.DataRecord.hiTHSW, 27)
+				Init_Sonde(Db.DataRecord.lowTHSW, 28)
+				Init_Sonde(Db.DataRecord.hiTHW, 29)
+				Init_Sonde(Db.DataRecord.lowTHW, 30)
 
 			Else
 				'*************************************************************************************
 				'Trai MinMax 
 				'*************************************************************************************
-				traite_Sonde(WeatherDatabase.DataRecord.insideTemp, 1)
-				traite_Sonde(WeatherDatabase.DataRecord.outsideTemp, 2)
-				traite_Sonde(CSng(WeatherDatabase.DataRecord.insideHum), 3)
-				traite_Sonde(CSng(WeatherDatabase.DataRecord.outsideHum), 4)
-				traite_Sonde(CSng(WeatherDatabase.DataRecord.windchill), 5)
-				traite_Sonde(CSng(WeatherDatabase.DataRecord.prose), 6)
-				traite_Sonde(CSng(WeatherDatabase.DataRecord.sealevelpressure), 7)
-				traite_Sonde(WeatherDatabase.DataRecord.soil1temperature, 8)
-				traite_Sonde(WeatherDatabase.DataRecord.soil1moisture, 11)
-				traite_Sonde(WeatherDatabase.DataRecord.soil2temperature, 9)
-				traite_Sonde(WeatherDatabase.DataRecord.soil2moisture, 12)
-				traite_Sonde(WeatherDatabase.DataRecord.soil3temperature, 10)
-				traite_Sonde(WeatherDatabase.DataRecord.soil3moisture, 13)
-				traite_Sonde(WeatherDatabase.DataRecord.windSpeed, 14)
-				traite_Sonde(WeatherDatabase.DataRecord.hiWindSpeed, 15)
-				traite_Sonde(WeatherDatabase.DataRecord.hiUV, 16)
-				traite_Sonde(WeatherDatabase.DataRecord.hisolarRad, 17)
-				traite_Sonde(WeatherDatabase.DataRecord.solarRad, 18)
-				traite_Sonde(WeatherDatabase.DataRecord.rain, 18)
-				traite_Sonde(WeatherDatabase.DataRecord.UV, 19)
-				traite_Sonde(WeatherDatabase.DataRecord.ET, 20)
-				traite_Sonde(WeatherDatabase.DataRecord.hiUV, 21)
+				traite_Sonde(Db.DataRecord.insideTemp, 1)
+				traite_Sonde(Db.DataRecord.outsideTemp, 2)
+				traite_Sonde(Db.DataRecord.insideHum, 3)
+				traite_Sonde(Db.DataRecord.outsideHum, 4)
+				traite_Sonde(Db.DataRecord.windchill, 5)
+				traite_Sonde(Db.DataRecord.prose, 6)
+				traite_Sonde(Db.DataRecord.sealevelpressure, 7)
+				traite_Sonde(Db.DataRecord.soil1temperature, 8)
+				traite_Sonde(Db.DataRecord.soil1moisture, 11)
+				traite_Sonde(Db.DataRecord.soil2temperature, 9)
+				traite_Sonde(Db.DataRecord.soil2moisture, 12)
+				traite_Sonde(Db.DataRecord.soil3temperature, 10)
+				traite_Sonde(Db.DataRecord.soil3moisture, 13)
+				traite_Sonde(Db.DataRecord.windSpeed, 14)
+				traite_Sonde(Db.DataRecord.hiWindSpeed, 15)
+				traite_Sonde(Db.DataRecord.hiUV, 16)
+				traite_Sonde(Db.DataRecord.hisolarRad, 17)
+				traite_Sonde(Db.DataRecord.solarRad, 18)
+				traite_Sonde(Db.DataRecord.rain, 18)
+				traite_Sonde(Db.DataRecord.UV, 19)
+				traite_Sonde(Db.DataRecord.ET, 20)
+				traite_Sonde(Db.DataRecord.hiUV, 21)
 
-				traite_Sonde(WeatherDatabase.DataRecord.degdaysheatingdaily, 23)
-				traite_Sonde(WeatherDatabase.DataRecord.degdayscoolingdaily, 24)
-				traite_Sonde(WeatherDatabase.DataRecord.windrun, 25)
-				traite_Sonde(WeatherDatabase.DataRecord.outheatindex, 26)
-				traite_Sonde(WeatherDatabase.DataRecord.hiTHSW, 27)
-				traite_Sonde(WeatherDatabase.DataRecord.lowTHSW, 28)
-				traite_Sonde(WeatherDatabase.DataRecord.hiTHW, 29)
-				traite_Sonde(WeatherDatabase.DataRecord.lowTHW, 30)
+				traite_Sonde(Db.DataRecord.degdaysheatingdaily, 23)
+				traite_Sonde(Db.DataRecord.degdayscoolingdaily, 24)
+				traite_Sonde(Db.DataRecord.windrun, 25)
+				traite_Sonde(Db.DataRecord.outheatindex, 26)
+				traite_Sonde(Db.DataRecord.hiTHSW, 27)
+				traite_Sonde(Db.DataRecord.lowTHSW, 28)
+				traite_Sonde(Db.DataRecord.hiTHW, 29)
+				traite_Sonde(Db.DataRecord.lowTHW, 30)
 
 			End If
 
@@ -459,23 +459,23 @@ Public Module MinMax
     End Function
     Private Function InsertMinMax() As Boolean
         Dim reqy As String
-        If WeatherDatabase._connection.State = ConnectionState.Closed Then Return False
+        If Db._connection.State = ConnectionState.Closed Then Return False
 
         ' Only drivers whose name starts with "My" get a USE statement selecting I_db
         ' first. A I_drv shorter than two characters throws at Substring.
-        If WeatherDatabase.I_drv.Substring(0, 2) = "My" Then
-            reqy = " USE " & WeatherDatabase.I_db
-            cmd = New OdbcCommand(reqy, WeatherDatabase._connection)
+        If Db.I_drv.Substring(0, 2) = "My" Then
+            reqy = " USE " & Db.I_db
+            cmd = New OdbcCommand(reqy, Db._connection)
             cmd.ExecuteNonQuery()
         End If
 
 		 Dim reqq As String
 		' Only Tstamp, recdateUTC and recdateTZ are inserted. The row's Tstamp becomes the key
 		' used by every later UPDATE for that day.
-		reqq = "INSERT INTO  MiniMaxi" & WeatherDatabase.I_table & " (Tstamp,recdateUTC,recdateTZ ) VALUES (" _
+		reqq = "INSERT INTO  MiniMaxi" & Db.I_table & " (Tstamp,recdateUTC,recdateTZ ) VALUES (" _
 		& CurrentRecord.Tstamp & "," & CurrentRecord.RecDate.ToString & "," & CurrentRecord.RecDateTZ.ToString & "); "
 		Try
-			cmd = New OdbcCommand(reqq, WeatherDatabase._connection)
+			cmd = New OdbcCommand(reqq, Db._connection)
 			cmd.ExecuteNonQuery()
         Catch ex1 As OdbcException
             Dim sb As New StringBuilder
@@ -486,20 +486,20 @@ Public Module MinMax
                 "Source: " & ex1.Errors(i).Source & vbCrLf & _
                 "NativeError: " & ex1.Errors(i).NativeError & vbCrLf)
             Next
-            WeatherDatabase.Log("Erreur SQL : minimaxi" & WeatherDatabase.I_table & sb.ToString())
+            Db.Log("Erreur SQL : minimaxi" & Db.I_table & sb.ToString())
             Try
-				If Not WeatherDatabase._connection.State = ConnectionState.Open Then
-					Call WeatherDatabase.Connexion_DB()
+				If Not Db._connection.State = ConnectionState.Open Then
+					Call Db.Connexion_DB()
 				End If
 				Dim reqy1 As String
-                reqy1 = "DELETE FROM MiniMaxi" & WeatherDatabase.I_table & " WHERE Tstamp = " & CurrentRecord.Tstamp & " ;"
-                cmd = New OdbcCommand(reqy1, WeatherDatabase._connection)
+                reqy1 = "DELETE FROM MiniMaxi" & Db.I_table & " WHERE Tstamp = " & CurrentRecord.Tstamp & " ;"
+                cmd = New OdbcCommand(reqy1, Db._connection)
                 cmd.ExecuteNonQuery()
-                cmd = New OdbcCommand(reqq, WeatherDatabase._connection)
+                cmd = New OdbcCommand(reqq, Db._connection)
                 cmd.ExecuteNonQuery()
             Catch
-                If WeatherDatabase._connection.State = ConnectionState.Closed Then
-                    WeatherDatabase.Log(vbCr & "Pas de connexion DB " & CurrentRecord.RecDateTZ.ToString & "  err" & vbCr & reqq & vbCr & ex1.ToString)
+                If Db._connection.State = ConnectionState.Closed Then
+                    Db.Log(vbCr & "Pas de connexion DB " & CurrentRecord.RecDateTZ.ToString & "  err" & vbCr & reqq & vbCr & ex1.ToString)
                     Return False
                 End If
                 Return False
@@ -507,7 +507,7 @@ Public Module MinMax
         Catch ex As Exception
             ' Any other failure is logged with the full statement and reported as False, and no
             ' row is created for the day.
-            WeatherDatabase.Log(vbCr & "Erreur minimaxi " & CurrentRecord.RecDateTZ.ToString & "  err" & vbCr & reqq & vbCr & ex.ToString)
+            Db.Log(vbCr & "Erreur minimaxi " & CurrentRecord.RecDateTZ.ToString & "  err" & vbCr & reqq & vbCr & ex.ToString)
             Return False
 		End Try
 
@@ -520,12 +520,12 @@ Public Module MinMax
     Private Function UpdateMinMax() As Boolean
         Dim reqx As String = ""
         Dim reqy As String
-		If WeatherDatabase._connection.State = ConnectionState.Closed Then Return False
+		If Db._connection.State = ConnectionState.Closed Then Return False
 		Try
 			Try
-				If WeatherDatabase.I_drv.Substring(0, 2) = "My" Then
-					reqy = " USE " & WeatherDatabase.I_db
-					cmd = New OdbcCommand(reqy, WeatherDatabase._connection)
+				If Db.I_drv.Substring(0, 2) = "My" Then
+					reqy = " USE " & Db.I_db
+					cmd = New OdbcCommand(reqy, Db._connection)
 					cmd.ExecuteNonQuery()
 				End If
 
@@ -537,160 +537,160 @@ Public Module MinMax
 			' 17 solar radiation, 26 heat and 27 to 30 THSW/THW. The daily totals are read from
 			' SondeJour 18, 19, 20, 23, 24 and 25. ET and degree days are formatted with four
 			' decimals and everything else with one.
-			reqx = "UPDATE MiniMaxi" & WeatherDatabase.I_table & "  " _
+			reqx = "UPDATE MiniMaxi" & Db.I_table & "  " _
 			& "SET " _
-			& "t_in_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(1).ValSonde) _
-			& " ,TStamp_t_in_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(1).Tstamp) _
-			& " ,recdate_t_in_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(1).RecDate) _
-			& " ,recdateTZ_t_in_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(1).RecDateTZ) _
-			& " ,t_in_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(1).ValSonde) _
-			& " ,TStamp_t_in_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(1).Tstamp) _
-			& " ,recdate_t_in_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(1).RecDate) _
-			& " ,recdateTZ_t_in_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(1).RecDateTZ) _
-			& " ,t_out_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(2).ValSonde) _
-			& " ,TStamp_t_out_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(2).Tstamp) _
-			& " ,recdate_t_out_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(2).RecDate) _
-			& " ,recdateTZ_t_out_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(2).RecDateTZ) _
-			& " ,t_out_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(2).ValSonde) _
-			& " ,TStamp_t_out_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(2).Tstamp) _
-			& " ,recdate_t_out_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(2).RecDate) _
-			& " ,recdateTZ_t_out_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(2).RecDateTZ) _
-			& " ,h_in_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(3).ValSonde) _
-			& " ,TStamp_h_in_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(3).Tstamp) _
-			& " ,recdate_h_in_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(3).RecDate) _
-			& " ,recdateTZ_h_in_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(3).RecDateTZ) _
-			& " ,h_in_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(3).ValSonde) _
-			& " ,TStamp_h_in_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(3).Tstamp) _
-			& " ,recdate_h_in_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(3).RecDate) _
-			& " ,recdateTZ_h_in_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(3).RecDateTZ) _
-			& " ,h_out_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(4).ValSonde) _
-			& " ,TStamp_h_out_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(4).Tstamp) _
-			& " ,recdate_h_out_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(4).RecDate) _
-			& " ,recdateTZ_h_out_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(4).RecDateTZ) _
-			& " ,h_out_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(4).ValSonde) _
-			& " ,TStamp_h_out_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(4).Tstamp) _
-			& " ,recdate_h_out_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(4).RecDate) _
-			& " ,recdateTZ_h_out_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(4).RecDateTZ) _
-			& " ,chill_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(5).ValSonde) _
-			& " ,TStamp_chill_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(5).Tstamp) _
-			& " ,recdate_chill_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(5).RecDate) _
-			& " ,recdateTZ_chill_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(5).RecDateTZ) _
-			& " ,chill_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(5).ValSonde) _
-			& " ,TStamp_chill_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(5).Tstamp) _
-			& " ,recdate_chill_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(5).RecDate) _
-			& " ,recdateTZ_chill_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(5).RecDateTZ) _
-			& " ,dew_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(6).ValSonde) _
-			& " ,TStamp_dew_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(6).Tstamp) _
-			& " ,recdate_dew_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(6).RecDate) _
-			& " ,recdateTZ_dew_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(6).RecDateTZ) _
-			& " ,dew_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(6).ValSonde) _
-			& " ,TStamp_dew_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(6).Tstamp) _
-			& " ,recdate_dew_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(6).RecDate) _
-			& " ,recdateTZ_dew_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(6).RecDateTZ) _
-			& " ,bar_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(7).ValSonde) _
-			& " ,TStamp_bar_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(7).Tstamp) _
-			& " ,recdate_bar_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(7).RecDate) _
-			& " ,recdateTZ_bar_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(7).RecDateTZ) _
-			& " ,bar_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(7).ValSonde) _
-			& " ,TStamp_bar_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(7).Tstamp) _
-			& " ,recdate_bar_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(7).RecDate) _
-			& " ,recdateTZ_bar_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(7).RecDateTZ) _
-			& " ,soil1temperature_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(8).ValSonde) _
-			& " ,TStamp_soil1temperature_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(8).Tstamp) _
-			& " ,recdate_soil1temperature_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(8).RecDate) _
-			& " ,recdateTZ_soil1temperature_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(8).RecDateTZ) _
-			& " ,soil1temperature_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(8).ValSonde) _
-			& " ,TStamp_soil1temperature_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(8).Tstamp) _
-			& " ,recdate_soil1temperature_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(8).RecDate) _
-			& " ,recdateTZ_soil1temperature_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(8).RecDateTZ) _
-			& " ,soil2temperature_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(9).ValSonde) _
-			& " ,TStamp_soil2temperature_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(9).Tstamp) _
-			& " ,recdate_soil2temperature_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(9).RecDate) _
-			& " ,recdateTZ_soil2temperature_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(9).RecDateTZ) _
-			& " ,soil2temperature_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(9).ValSonde) _
-			& " ,TStamp_soil2temperature_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(9).Tstamp) _
-			& " ,recdate_soil2temperature_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(9).RecDate) _
-			& " ,recdateTZ_soil2temperature_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(9).RecDateTZ) _
-			 & " ,soil3temperature_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(10).ValSonde) _
-			& " ,TStamp_soil3temperature_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(10).Tstamp) _
-			& " ,recdate_soil3temperature_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(10).RecDate) _
-			& " ,recdateTZ_soil3temperature_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(10).RecDateTZ) _
-			& " ,soil3temperature_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(10).ValSonde) _
-			& " ,TStamp_soil3temperature_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(10).Tstamp) _
-			& " ,recdate_soil3temperature_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(10).RecDate) _
-			& " ,recdateTZ_soil3temperature_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(10).RecDateTZ) _
-			& " ,soil1moisture_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(11).ValSonde) _
-			& " ,TStamp_soil1moisture_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(11).Tstamp) _
-			& " ,recdate_soil1moisture_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(11).RecDate) _
-			& " ,recdateTZ_soil1moisture_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(11).RecDateTZ) _
-			& " ,soil1moisture_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(11).ValSonde) _
-			& " ,TStamp_soil1moisture_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(11).Tstamp) _
-			& " ,recdate_soil1moisture_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(11).RecDate) _
-			& " ,recdateTZ_soil1moisture_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(11).RecDateTZ) _
-			& " ,soil2moisture_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(12).ValSonde) _
-			& " ,TStamp_soil2moisture_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(12).Tstamp) _
-			& " ,recdate_soil2moisture_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(12).RecDate) _
-			& " ,recdateTZ_soil2moisture_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(12).RecDateTZ) _
-			& " ,soil2moisture_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(12).ValSonde) _
-			& " ,TStamp_soil2moisture_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(12).Tstamp) _
-			& " ,recdate_soil2moisture_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(12).RecDate) _
-			& " ,recdateTZ_soil2moisture_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(12).RecDateTZ) _
-			& " ,soil3moisture_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(13).ValSonde) _
-			& " ,TStamp_soil3moisture_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(13).Tstamp) _
-			& " ,recdate_soil3moisture_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(13).RecDate) _
-			& " ,recdateTZ_soil3moisture_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(13).RecDateTZ) _
-			& " ,soil3moisture_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(13).ValSonde) _
-			& " ,TStamp_soil3moisture_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(13).Tstamp) _
-			& " ,recdate_soil3moisture_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(13).RecDate) _
-			& " ,recdateTZ_soil3moisture_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(13).RecDateTZ) _
-			 & " ,vent_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(14).ValSonde) _
-			& " ,TStamp_vent_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(14).Tstamp) _
-			& " ,recdate_vent_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(14).RecDate) _
-			& " ,recdateTZ_vent_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(14).RecDateTZ) _
-			& " ,Gust_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(15).ValSonde) _
-			& " ,TStamp_Gust_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(15).Tstamp) _
-			& " ,recdate_Gust_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(15).RecDate) _
-			& " ,recdateTZ_Gust_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(15).RecDateTZ) _
-			& " ,UV_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(16).ValSonde) _
-			& " ,TStamp_UV_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(16).Tstamp) _
-			& " ,recdate_UV_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(16).RecDate) _
-			& " ,recdateTZ_UV_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(16).RecDateTZ) _
-			& " ,SolarRad_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(17).ValSonde) _
-			& " ,TStamp_SolarRad_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(17).Tstamp) _
-			& " ,recdate_SolarRad_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(17).RecDate) _
-			& " ,recdateTZ_SolarRad_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(17).RecDateTZ) _
-			& " ,Rain_jour = " & WeatherDatabase.FormatOneDecimal(SondeJour(18).ValSonde) _
-			& " ,t_in_moy = " & WeatherDatabase.FormatOneDecimal(SondeAvg(1).ValSonde) _
-			& " ,t_out_moy = " & WeatherDatabase.FormatOneDecimal(SondeAvg(2).ValSonde) _
-			& " ,h_in_moy = " & WeatherDatabase.FormatOneDecimal(SondeAvg(3).ValSonde) _
-			& " ,h_out_moy = " & WeatherDatabase.FormatOneDecimal(SondeAvg(4).ValSonde) _
-			& " ,chill_moy = " & WeatherDatabase.FormatOneDecimal(SondeAvg(5).ValSonde) _
-			& " ,dew_moy = " & WeatherDatabase.FormatOneDecimal(SondeAvg(6).ValSonde) _
-			& " ,bar_moy = " & WeatherDatabase.FormatOneDecimal(SondeAvg(7).ValSonde) _
-			& " ,vent_moy = " & WeatherDatabase.FormatOneDecimal(SondeAvg(14).ValSonde) _
-			& " ,gust_moy = " & WeatherDatabase.FormatOneDecimal(SondeAvg(15).ValSonde) _
-			& " ,heat_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(26).ValSonde) _
-			 & " ,TStamp_heat_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(26).Tstamp) _
-			& " ,recdate_heat_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(26).RecDate) _
-			& " ,recdateTZ_heat_mini = " & WeatherDatabase.FormatOneDecimal(SondeMin(26).RecDateTZ) _
-			& " ,heat_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(26).ValSonde) _
-			& " ,TStamp_heat_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(26).Tstamp) _
-			& " ,recdate_heat_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(26).RecDate) _
-			& " ,recdateTZ_heat_maxi = " & WeatherDatabase.FormatOneDecimal(SondeMax(26).RecDateTZ) _
-			& " ,hithsw = " & WeatherDatabase.FormatOneDecimal(SondeMax(27).ValSonde) _
-			& " ,lowthsw = " & WeatherDatabase.FormatOneDecimal(SondeMin(28).ValSonde) _
-			& " ,hithw = " & WeatherDatabase.FormatOneDecimal(SondeMax(29).ValSonde) _
-			& " ,lowthw = " & WeatherDatabase.FormatOneDecimal(SondeMin(30).ValSonde) _
-			& " ,UV_Dose_jour = " & WeatherDatabase.FormatOneDecimal(SondeJour(19).ValSonde) _
-			& " ,SolarRad_Jour = " & WeatherDatabase.FormatOneDecimal(SondeAvg(17).ValSonde) _
-			& " ,ET_jour = " & WeatherDatabase.FormatFourDecimals(SondeJour(20).ValSonde) _
-			& " ,WindRun_Jour = " & WeatherDatabase.FormatOneDecimal(SondeJour(25).ValSonde) _
-			& " ,DegDayHeat_Jour = " & WeatherDatabase.FormatFourDecimals(SondeJour(23).ValSonde) _
-		 & " ,DegDayCool_Jour = " & WeatherDatabase.FormatFourDecimals(SondeJour(24).ValSonde) _
+			& "t_in_mini = " & Db.FormatOneDecimal(SondeMin(1).ValSonde) _
+			& " ,TStamp_t_in_mini = " & Db.FormatOneDecimal(SondeMin(1).Tstamp) _
+			& " ,recdate_t_in_mini = " & Db.FormatOneDecimal(SondeMin(1).RecDate) _
+			& " ,recdateTZ_t_in_mini = " & Db.FormatOneDecimal(SondeMin(1).RecDateTZ) _
+			& " ,t_in_maxi = " & Db.FormatOneDecimal(SondeMax(1).ValSonde) _
+			& " ,TStamp_t_in_maxi = " & Db.FormatOneDecimal(SondeMax(1).Tstamp) _
+			& " ,recdate_t_in_maxi = " & Db.FormatOneDecimal(SondeMax(1).RecDate) _
+			& " ,recdateTZ_t_in_maxi = " & Db.FormatOneDecimal(SondeMax(1).RecDateTZ) _
+			& " ,t_out_mini = " & Db.FormatOneDecimal(SondeMin(2).ValSonde) _
+			& " ,TStamp_t_out_mini = " & Db.FormatOneDecimal(SondeMin(2).Tstamp) _
+			& " ,recdate_t_out_mini = " & Db.FormatOneDecimal(SondeMin(2).RecDate) _
+			& " ,recdateTZ_t_out_mini = " & Db.FormatOneDecimal(SondeMin(2).RecDateTZ) _
+			& " ,t_out_maxi = " & Db.FormatOneDecimal(SondeMax(2).ValSonde) _
+			& " ,TStamp_t_out_maxi = " & Db.FormatOneDecimal(SondeMax(2).Tstamp) _
+			& " ,recdate_t_out_maxi = " & Db.FormatOneDecimal(SondeMax(2).RecDate) _
+			& " ,recdateTZ_t_out_maxi = " & Db.FormatOneDecimal(SondeMax(2).RecDateTZ) _
+			& " ,h_in_mini = " & Db.FormatOneDecimal(SondeMin(3).ValSonde) _
+			& " ,TStamp_h_in_mini = " & Db.FormatOneDecimal(SondeMin(3).Tstamp) _
+			& " ,recdate_h_in_mini = " & Db.FormatOneDecimal(SondeMin(3).RecDate) _
+			& " ,recdateTZ_h_in_mini = " & Db.FormatOneDecimal(SondeMin(3).RecDateTZ) _
+			& " ,h_in_maxi = " & Db.FormatOneDecimal(SondeMax(3).ValSonde) _
+			& " ,TStamp_h_in_maxi = " & Db.FormatOneDecimal(SondeMax(3).Tstamp) _
+			& " ,recdate_h_in_maxi = " & Db.FormatOneDecimal(SondeMax(3).RecDate) _
+			& " ,recdateTZ_h_in_maxi = " & Db.FormatOneDecimal(SondeMax(3).RecDateTZ) _
+			& " ,h_out_mini = " & Db.FormatOneDecimal(SondeMin(4).ValSonde) _
+			& " ,TStamp_h_out_mini = " & Db.FormatOneDecimal(SondeMin(4).Tstamp) _
+			& " ,recdate_h_out_mini = " & Db.FormatOneDecimal(SondeMin(4).RecDate) _
+			& " ,recdateTZ_h_out_mini = " & Db.FormatOneDecimal(SondeMin(4).RecDateTZ) _
+			& " ,h_out_maxi = " & Db.FormatOneDecimal(SondeMax(4).ValSonde) _
+			& " ,TStamp_h_out_maxi = " & Db.FormatOneDecimal(SondeMax(4).Tstamp) _
+			& " ,recdate_h_out_maxi = " & Db.FormatOneDecimal(SondeMax(4).RecDate) _
+			& " ,recdateTZ_h_out_maxi = " & Db.FormatOneDecimal(SondeMax(4).RecDateTZ) _
+			& " ,chill_mini = " & Db.FormatOneDecimal(SondeMin(5).ValSonde) _
+			& " ,TStamp_chill_mini = " & Db.FormatOneDecimal(SondeMin(5).Tstamp) _
+			& " ,recdate_chill_mini = " & Db.FormatOneDecimal(SondeMin(5).RecDate) _
+			& " ,recdateTZ_chill_mini = " & Db.FormatOneDecimal(SondeMin(5).RecDateTZ) _
+			& " ,chill_maxi = " & Db.FormatOneDecimal(SondeMax(5).ValSonde) _
+			& " ,TStamp_chill_maxi = " & Db.FormatOneDecimal(SondeMax(5).Tstamp) _
+			& " ,recdate_chill_maxi = " & Db.FormatOneDecimal(SondeMax(5).RecDate) _
+			& " ,recdateTZ_chill_maxi = " & Db.FormatOneDecimal(SondeMax(5).RecDateTZ) _
+			& " ,dew_mini = " & Db.FormatOneDecimal(SondeMin(6).ValSonde) _
+			& " ,TStamp_dew_mini = " & Db.FormatOneDecimal(SondeMin(6).Tstamp) _
+			& " ,recdate_dew_mini = " & Db.FormatOneDecimal(SondeMin(6).RecDate) _
+			& " ,recdateTZ_dew_mini = " & Db.FormatOneDecimal(SondeMin(6).RecDateTZ) _
+			& " ,dew_maxi = " & Db.FormatOneDecimal(SondeMax(6).ValSonde) _
+			& " ,TStamp_dew_maxi = " & Db.FormatOneDecimal(SondeMax(6).Tstamp) _
+			& " ,recdate_dew_maxi = " & Db.FormatOneDecimal(SondeMax(6).RecDate) _
+			& " ,recdateTZ_dew_maxi = " & Db.FormatOneDecimal(SondeMax(6).RecDateTZ) _
+			& " ,bar_mini = " & Db.FormatOneDecimal(SondeMin(7).ValSonde) _
+			& " ,TStamp_bar_mini = " & Db.FormatOneDecimal(SondeMin(7).Tstamp) _
+			& " ,recdate_bar_mini = " & Db.FormatOneDecimal(SondeMin(7).RecDate) _
+			& " ,recdateTZ_bar_mini = " & Db.FormatOneDecimal(SondeMin(7).RecDateTZ) _
+			& " ,bar_maxi = " & Db.FormatOneDecimal(SondeMax(7).ValSonde) _
+			& " ,TStamp_bar_maxi = " & Db.FormatOneDecimal(SondeMax(7).Tstamp) _
+			& " ,recdate_bar_maxi = " & Db.FormatOneDecimal(SondeMax(7).RecDate) _
+			& " ,recdateTZ_bar_maxi = " & Db.FormatOneDecimal(SondeMax(7).RecDateTZ) _
+			& " ,soil1temperature_mini = " & Db.FormatOneDecimal(SondeMin(8).ValSonde) _
+			& " ,TStamp_soil1temperature_mini = " & Db.FormatOneDecimal(SondeMin(8).Tstamp) _
+			& " ,recdate_soil1temperature_mini = " & Db.FormatOneDecimal(SondeMin(8).RecDate) _
+			& " ,recdateTZ_soil1temperature_mini = " & Db.FormatOneDecimal(SondeMin(8).RecDateTZ) _
+			& " ,soil1temperature_maxi = " & Db.FormatOneDecimal(SondeMax(8).ValSonde) _
+			& " ,TStamp_soil1temperature_maxi = " & Db.FormatOneDecimal(SondeMax(8).Tstamp) _
+			& " ,recdate_soil1temperature_maxi = " & Db.FormatOneDecimal(SondeMax(8).RecDate) _
+			& " ,recdateTZ_soil1temperature_maxi = " & Db.FormatOneDecimal(SondeMax(8).RecDateTZ) _
+			& " ,soil2temperature_mini = " & Db.FormatOneDecimal(SondeMin(9).ValSonde) _
+			& " ,TStamp_soil2temperature_mini = " & Db.FormatOneDecimal(SondeMin(9).Tstamp) _
+			& " ,recdate_soil2temperature_mini = " & Db.FormatOneDecimal(SondeMin(9).RecDate) _
+			& " ,recdateTZ_soil2temperature_mini = " & Db.FormatOneDecimal(SondeMin(9).RecDateTZ) _
+			& " ,soil2temperature_maxi = " & Db.FormatOneDecimal(SondeMax(9).ValSonde) _
+			& " ,TStamp_soil2temperature_maxi = " & Db.FormatOneDecimal(SondeMax(9).Tstamp) _
+			& " ,recdate_soil2temperature_maxi = " & Db.FormatOneDecimal(SondeMax(9).RecDate) _
+			& " ,recdateTZ_soil2temperature_maxi = " & Db.FormatOneDecimal(SondeMax(9).RecDateTZ) _
+			 & " ,soil3temperature_mini = " & Db.FormatOneDecimal(SondeMin(10).ValSonde) _
+			& " ,TStamp_soil3temperature_mini = " & Db.FormatOneDecimal(SondeMin(10).Tstamp) _
+			& " ,recdate_soil3temperature_mini = " & Db.FormatOneDecimal(SondeMin(10).RecDate) _
+			& " ,recdateTZ_soil3temperature_mini = " & Db.FormatOneDecimal(SondeMin(10).RecDateTZ) _
+			& " ,soil3temperature_maxi = " & Db.FormatOneDecimal(SondeMax(10).ValSonde) _
+			& " ,TStamp_soil3temperature_maxi = " & Db.FormatOneDecimal(SondeMax(10).Tstamp) _
+			& " ,recdate_soil3temperature_maxi = " & Db.FormatOneDecimal(SondeMax(10).RecDate) _
+			& " ,recdateTZ_soil3temperature_maxi = " & Db.FormatOneDecimal(SondeMax(10).RecDateTZ) _
+			& " ,soil1moisture_mini = " & Db.FormatOneDecimal(SondeMin(11).ValSonde) _
+			& " ,TStamp_soil1moisture_mini = " & Db.FormatOneDecimal(SondeMin(11).Tstamp) _
+			& " ,recdate_soil1moisture_mini = " & Db.FormatOneDecimal(SondeMin(11).RecDate) _
+			& " ,recdateTZ_soil1moisture_mini = " & Db.FormatOneDecimal(SondeMin(11).RecDateTZ) _
+			& " ,soil1moisture_maxi = " & Db.FormatOneDecimal(SondeMax(11).ValSonde) _
+			& " ,TStamp_soil1moisture_maxi = " & Db.FormatOneDecimal(SondeMax(11).Tstamp) _
+			& " ,recdate_soil1moisture_maxi = " & Db.FormatOneDecimal(SondeMax(11).RecDate) _
+			& " ,recdateTZ_soil1moisture_maxi = " & Db.FormatOneDecimal(SondeMax(11).RecDateTZ) _
+			& " ,soil2moisture_mini = " & Db.FormatOneDecimal(SondeMin(12).ValSonde) _
+			& " ,TStamp_soil2moisture_mini = " & Db.FormatOneDecimal(SondeMin(12).Tstamp) _
+			& " ,recdate_soil2moisture_mini = " & Db.FormatOneDecimal(SondeMin(12).RecDate) _
+			& " ,recdateTZ_soil2moisture_mini = " & Db.FormatOneDecimal(SondeMin(12).RecDateTZ) _
+			& " ,soil2moisture_maxi = " & Db.FormatOneDecimal(SondeMax(12).ValSonde) _
+			& " ,TStamp_soil2moisture_maxi = " & Db.FormatOneDecimal(SondeMax(12).Tstamp) _
+			& " ,recdate_soil2moisture_maxi = " & Db.FormatOneDecimal(SondeMax(12).RecDate) _
+			& " ,recdateTZ_soil2moisture_maxi = " & Db.FormatOneDecimal(SondeMax(12).RecDateTZ) _
+			& " ,soil3moisture_mini = " & Db.FormatOneDecimal(SondeMin(13).ValSonde) _
+			& " ,TStamp_soil3moisture_mini = " & Db.FormatOneDecimal(SondeMin(13).Tstamp) _
+			& " ,recdate_soil3moisture_mini = " & Db.FormatOneDecimal(SondeMin(13).RecDate) _
+			& " ,recdateTZ_soil3moisture_mini = " & Db.FormatOneDecimal(SondeMin(13).RecDateTZ) _
+			& " ,soil3moisture_maxi = " & Db.FormatOneDecimal(SondeMax(13).ValSonde) _
+			& " ,TStamp_soil3moisture_maxi = " & Db.FormatOneDecimal(SondeMax(13).Tstamp) _
+			& " ,recdate_soil3moisture_maxi = " & Db.FormatOneDecimal(SondeMax(13).RecDate) _
+			& " ,recdateTZ_soil3moisture_maxi = " & Db.FormatOneDecimal(SondeMax(13).RecDateTZ) _
+			 & " ,vent_maxi = " & Db.FormatOneDecimal(SondeMax(14).ValSonde) _
+			& " ,TStamp_vent_maxi = " & Db.FormatOneDecimal(SondeMax(14).Tstamp) _
+			& " ,recdate_vent_maxi = " & Db.FormatOneDecimal(SondeMax(14).RecDate) _
+			& " ,recdateTZ_vent_maxi = " & Db.FormatOneDecimal(SondeMax(14).RecDateTZ) _
+			& " ,Gust_maxi = " & Db.FormatOneDecimal(SondeMax(15).ValSonde) _
+			& " ,TStamp_Gust_maxi = " & Db.FormatOneDecimal(SondeMax(15).Tstamp) _
+			& " ,recdate_Gust_maxi = " & Db.FormatOneDecimal(SondeMax(15).RecDate) _
+			& " ,recdateTZ_Gust_maxi = " & Db.FormatOneDecimal(SondeMax(15).RecDateTZ) _
+			& " ,UV_maxi = " & Db.FormatOneDecimal(SondeMax(16).ValSonde) _
+			& " ,TStamp_UV_maxi = " & Db.FormatOneDecimal(SondeMax(16).Tstamp) _
+			& " ,recdate_UV_maxi = " & Db.FormatOneDecimal(SondeMax(16).RecDate) _
+			& " ,recdateTZ_UV_maxi = " & Db.FormatOneDecimal(SondeMax(16).RecDateTZ) _
+			& " ,SolarRad_maxi = " & Db.FormatOneDecimal(SondeMax(17).ValSonde) _
+			& " ,TStamp_SolarRad_maxi = " & Db.FormatOneDecimal(SondeMax(17).Tstamp) _
+			& " ,recdate_SolarRad_maxi = " & Db.FormatOneDecimal(SondeMax(17).RecDate) _
+			& " ,recdateTZ_SolarRad_maxi = " & Db.FormatOneDecimal(SondeMax(17).RecDateTZ) _
+			& " ,Rain_jour = " & Db.FormatOneDecimal(SondeJour(18).ValSonde) _
+			& " ,t_in_moy = " & Db.FormatOneDecimal(SondeAvg(1).ValSonde) _
+			& " ,t_out_moy = " & Db.FormatOneDecimal(SondeAvg(2).ValSonde) _
+			& " ,h_in_moy = " & Db.FormatOneDecimal(SondeAvg(3).ValSonde) _
+			& " ,h_out_moy = " & Db.FormatOneDecimal(SondeAvg(4).ValSonde) _
+			& " ,chill_moy = " & Db.FormatOneDecimal(SondeAvg(5).ValSonde) _
+			& " ,dew_moy = " & Db.FormatOneDecimal(SondeAvg(6).ValSonde) _
+			& " ,bar_moy = " & Db.FormatOneDecimal(SondeAvg(7).ValSonde) _
+			& " ,vent_moy = " & Db.FormatOneDecimal(SondeAvg(14).ValSonde) _
+			& " ,gust_moy = " & Db.FormatOneDecimal(SondeAvg(15).ValSonde) _
+			& " ,heat_mini = " & Db.FormatOneDecimal(SondeMin(26).ValSonde) _
+			 & " ,TStamp_heat_mini = " & Db.FormatOneDecimal(SondeMin(26).Tstamp) _
+			& " ,recdate_heat_mini = " & Db.FormatOneDecimal(SondeMin(26).RecDate) _
+			& " ,recdateTZ_heat_mini = " & Db.FormatOneDecimal(SondeMin(26).RecDateTZ) _
+			& " ,heat_maxi = " & Db.FormatOneDecimal(SondeMax(26).ValSonde) _
+			& " ,TStamp_heat_maxi = " & Db.FormatOneDecimal(SondeMax(26).Tstamp) _
+			& " ,recdate_heat_maxi = " & Db.FormatOneDecimal(SondeMax(26).RecDate) _
+			& " ,recdateTZ_heat_maxi = " & Db.FormatOneDecimal(SondeMax(26).RecDateTZ) _
+			& " ,hithsw = " & Db.FormatOneDecimal(SondeMax(27).ValSonde) _
+			& " ,lowthsw = " & Db.FormatOneDecimal(SondeMin(28).ValSonde) _
+			& " ,hithw = " & Db.FormatOneDecimal(SondeMax(29).ValSonde) _
+			& " ,lowthw = " & Db.FormatOneDecimal(SondeMin(30).ValSonde) _
+			& " ,UV_Dose_jour = " & Db.FormatOneDecimal(SondeJour(19).ValSonde) _
+			& " ,SolarRad_Jour = " & Db.FormatOneDecimal(SondeAvg(17).ValSonde) _
+			& " ,ET_jour = " & Db.FormatFourDecimals(SondeJour(20).ValSonde) _
+			& " ,WindRun_Jour = " & Db.FormatOneDecimal(SondeJour(25).ValSonde) _
+			& " ,DegDayHeat_Jour = " & Db.FormatFourDecimals(SondeJour(23).ValSonde) _
+		 & " ,DegDayCool_Jour = " & Db.FormatFourDecimals(SondeJour(24).ValSonde) _
 			& "  WHERE tstamp = " & CurrentRecord.Tstamp _
 			& " ;"
 			' If no row has this Tstamp, the UPDATE changes nothing and raises no error.
-			cmd = New OdbcCommand(reqx, WeatherDatabase._connection)
+			cmd = New OdbcCommand(reqx, Db._connection)
 			cmd.ExecuteNonQuery()
 			Return True
 		Catch ex As Exception
@@ -700,30 +700,30 @@ Public Module MinMax
 			If reqx = "" Then Return True
 
 
-			WeatherDatabase.Log("Erreur  base de données *" & vbCr & reqx & vbCr & ex.ToString & vbCr & "perte d'accès à la base de données" & vbCr & "Tentative de reprise")
-			If WeatherDatabase._connection.State = ConnectionState.Closed Then
+			Db.Log("Erreur  base de données *" & vbCr & reqx & vbCr & ex.ToString & vbCr & "perte d'accès à la base de données" & vbCr & "Tentative de reprise")
+			If Db._connection.State = ConnectionState.Closed Then
 				Return False
 			End If
 			Try
 				cmd.ExecuteNonQuery()
 				' The statement is retried after re-selecting the database only for drivers whose
 				' name starts with "My".
-				If WeatherDatabase.I_drv.Substring(0, 2) = "My" Then
-					reqy = " USE " & WeatherDatabase.I_db
-					cmd = New OdbcCommand(reqy, WeatherDatabase._connection)
+				If Db.I_drv.Substring(0, 2) = "My" Then
+					reqy = " USE " & Db.I_db
+					cmd = New OdbcCommand(reqy, Db._connection)
 					cmd.ExecuteNonQuery()
-					cmd = New OdbcCommand(reqx, WeatherDatabase._connection)
+					cmd = New OdbcCommand(reqx, Db._connection)
 					cmd.ExecuteNonQuery()
 				End If
 			Catch ex2 As Exception
 				' MsgBox is modal, so processing of readings waits here until the dialog is
 				' closed.
-				Dim result = MsgBox("Erreur base de données  non récupérable TABLE MiniMaxi" & WeatherDatabase.I_table & vbCr & "perte d'accès à la base de données" & vbCr & "Arrêt de l'application", MsgBoxStyle.OkOnly, "Base de données").ToString()
-				WeatherDatabase.Log("Erreur base de données  non récupérable TABLE MiniMaxi" & vbCr & reqx & vbCr & ex2.ToString & vbCr & "perte d'accès à la base de données" & vbCr & "Arrêt de l'application")
+				Dim result = MsgBox("Erreur base de données  non récupérable TABLE MiniMaxi" & Db.I_table & vbCr & "perte d'accès à la base de données" & vbCr & "Arrêt de l'application", MsgBoxStyle.OkOnly, "Base de données").ToString()
+				Db.Log("Erreur base de données  non récupérable TABLE MiniMaxi" & vbCr & reqx & vbCr & ex2.ToString & vbCr & "perte d'accès à la base de données" & vbCr & "Arrêt de l'application")
                 '*****************************************************************************************
                 'appel alert
                 '*****************************************************************************************
-                WeatherDatabase.HS = True
+                Db.HS = True
 
                 Return False
 			End Try
@@ -742,18 +742,18 @@ Public Module MinMax
         ReDim SondeJour(30)
         ReDim SondeAvg(30)
         Dim req As String = ""
-        If WeatherDatabase._connection.State = ConnectionState.Closed Then Return False
+        If Db._connection.State = ConnectionState.Closed Then Return False
         ' The Reader indexes below are positional and must follow this select list.
         ' sum(instantrain) appears at both position 0 and position 11. The source is the readings
         ' table I_table itself, not the MiniMaxi table, limited to readings since the current
         ' day's row was created.
         req = "SELECT sum(instantrain), avg(indoortemperature),avg(outdoortemperature),avg(indoorhumidity),avg(outdoorhumidity)," _
                 & "avg(windchill),avg(dewpoint),avg(sealevelpressure),avg(windspeed),avg(windgust), sum(windrun), sum(instantrain)," _
-                & " sum(degdaysheating), sum(degdayscooling), avg(solarradiation), sum(evapotranspiration), sum(uvindex) FROM " & WeatherDatabase.I_table _
+                & " sum(degdaysheating), sum(degdayscooling), avg(solarradiation), sum(evapotranspiration), sum(uvindex) FROM " & Db.I_table _
                 & " WHERE TStamp >= " & CurrentRecord.Tstamp & " ;"
 
         Try
-            cmd = New OdbcCommand(req, WeatherDatabase._connection)
+            cmd = New OdbcCommand(req, Db._connection)
             Reader = cmd.ExecuteReader()
             Reader.Read()
             ' When no reading exists yet at or after CurrentRecord.Tstamp, sum and avg return NULL
@@ -772,16 +772,16 @@ Public Module MinMax
             SondeAvg(15).ValSonde = CSng(Reader(9))
             ' The current reading's value is added on top of the stored sum. For example, a stored
             ' windrun sum of 12.5 plus a current windrun of 0.3 gives 12.8.
-            SondeJour(25).ValSonde = CSng(Reader(10)) + CSng(WeatherDatabase.DataRecord.windrun)
-            SondeJour(18).ValSonde = CSng(Reader(11)) + CSng(WeatherDatabase.DataRecord.rain)
-            SondeJour(23).ValSonde = CSng(Reader(12)) + CSng(WeatherDatabase.DataRecord.degdaysheating)
-            SondeJour(24).ValSonde = CSng(Reader(13)) + CSng(WeatherDatabase.DataRecord.degdayscooling)
+            SondeJour(25).ValSonde = CSng(Reader(10)) + Db.DataRecord.windrun
+            SondeJour(18).ValSonde = CSng(Reader(11)) + Db.DataRecord.rain
+            SondeJour(23).ValSonde = CSng(Reader(12)) + Db.DataRecord.degdaysheating
+            SondeJour(24).ValSonde = CSng(Reader(13)) + Db.DataRecord.degdayscooling
             SondeAvg(17).ValSonde = CSng(Reader(14))
-            SondeJour(20).ValSonde = CSng(Reader(15)) + CSng(WeatherDatabase.DataRecord.ET)
-            SondeJour(19).ValSonde = CSng(Reader(16)) + CSng(WeatherDatabase.DataRecord.UV)
+            SondeJour(20).ValSonde = CSng(Reader(15)) + Db.DataRecord.ET
+            SondeJour(19).ValSonde = CSng(Reader(16)) + Db.DataRecord.UV
 
         Catch ex As Exception
-            WeatherDatabase.Log("calc_avg" & ex.ToString)
+            Db.Log("calc_avg" & ex.ToString)
         End Try
         If Not IsNothing(Reader) Then Reader.Close()
 
@@ -796,14 +796,14 @@ Public Module MinMax
 	''' </summary>
 	Public Function Get_MinMax() As Boolean
 		Dim req As String = ""
-		If WeatherDatabase._connection.State = ConnectionState.Closed Then Return False
+		If Db._connection.State = ConnectionState.Closed Then Return False
 		' Descending order with a single Read picks the newest row at or after
 		' CurrentRecord.Tstamp. At start-up Tstamp is 0, so this is simply the newest row in the
 		' table.
-		req = "SELECT  tstamp,recdateutc,recdatetz FROM MiniMaxi" & WeatherDatabase.I_table & " WHERE TStamp >= " & CurrentRecord.Tstamp & " order by 1 desc;"
+		req = "SELECT  tstamp,recdateutc,recdatetz FROM MiniMaxi" & Db.I_table & " WHERE TStamp >= " & CurrentRecord.Tstamp & " order by 1 desc;"
 
 		Try
-			cmd = New OdbcCommand(req, WeatherDatabase._connection)
+			cmd = New OdbcCommand(req, Db._connection)
 			Reader = cmd.ExecuteReader()
 			Reader.Read()
 			' HasRows is tested after Read. An empty result leaves CurrentRecord as it was and
