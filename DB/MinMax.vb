@@ -77,8 +77,6 @@ Public Module MinMax
 	'Trai MinMax 
 	'***************************************************************************************
     Public Function traite_Sonde(ByVal Value As Single, ByVal i As Integer) As Boolean
-        If IsNothing(SondeMin(1).ValSonde) Then
-        End If
 		' A zero Tstamp means this minimum slot was cleared by a ReDim and never filled. The first
 		' reading seeds it, because otherwise the zero left by the ReDim would stay the minimum
 		' against any positive reading.
@@ -718,7 +716,7 @@ Public Module MinMax
 			Catch ex2 As Exception
 				' MsgBox is modal, so processing of readings waits here until the dialog is
 				' closed.
-				Dim result = MsgBox("Erreur base de données  non récupérable TABLE MiniMaxi" & Db.I_table & vbCr & "perte d'accès à la base de données" & vbCr & "Arrêt de l'application", MsgBoxStyle.OkOnly, "Base de données").ToString()
+				MsgBox("Erreur base de données  non récupérable TABLE MiniMaxi" & Db.I_table & vbCr & "perte d'accès à la base de données" & vbCr & "Arrêt de l'application", MsgBoxStyle.OkOnly, "Base de données")
 				Db.Log("Erreur base de données  non récupérable TABLE MiniMaxi" & vbCr & reqx & vbCr & ex2.ToString & vbCr & "perte d'accès à la base de données" & vbCr & "Arrêt de l'application")
                 '*****************************************************************************************
                 'appel alert

@@ -202,9 +202,7 @@ Public Class Db
     ''' Does the reverse of the Format helpers, turning a dot decimal back into a comma decimal.
     ''' </summary>
     Public Shared Function ToFrenchDecimal(ByVal Valeur_A_Valider As String) As String
-        Dim Nv_Valeur As String = Valeur_A_Valider
-        Nv_Valeur = Replace(Nv_Valeur, ".", ",")
-        Return Nv_Valeur
+        Return Replace(Valeur_A_Valider, ".", ",")
     End Function
     ''' <summary>
     ''' The password as VP2SQL.DB keeps it: protected for the current user (DPAPI), in base 64.
@@ -353,7 +351,7 @@ Public Class Db
                 Dim loggedConnection As New OdbcConnectionStringBuilder(_connection.ConnectionString)
                 loggedConnection.Remove("PWD")
                 Log(Now.ToString & "Connection KO, paramètres invalides" & vbCr & loggedConnection.ConnectionString & vbCr & Err.ToString)
-                Dim result As MsgBoxResult = MsgBox("Connection KO, paramètres invalides" & vbCr & _connection.ConnectionString & vbCr & Err.ToString, MsgBoxStyle.Information, "OK")
+                MsgBox("Connection KO, paramètres invalides" & vbCr & _connection.ConnectionString & vbCr & Err.ToString, MsgBoxStyle.Information, "OK")
                 _connection = New OdbcConnection
             ElseIf Not hasrun Then
                 Dim result As MsgBoxResult = MsgBox("Il n'y a pas d'accès à la base de données au démarrage." & vbCr & " Veuillez corriger le problème", MsgBoxStyle.RetryCancel, "OK")
@@ -384,7 +382,6 @@ Public Class Db
 
 
         Dim DbloRequete As String = ""
-        Dim lastError As Exception
         Try
 
 
@@ -401,7 +398,6 @@ Public Class Db
 
             Return True
         Catch ex As Exception
-            lastError = ex
             If Not running Then
                 retry = False
                 Return False
@@ -887,8 +883,6 @@ Public Class Db
             DéConnexion_DB()
             Return True
         Catch ex As System.Exception
-            Dim Err As System.Exception
-            Err = ex
             If Not IsNothing(Reader) Then Reader.Close()
             Return True
         End Try
@@ -942,18 +936,16 @@ Public Class Db
     ''' </summary>
     Public Shared Function TimestampToDate(ByRef _UnixTimeStamp As ULong) As String
         'retour UTC
-        Dim ToDate As New DateTime(1970, 1, 1, 0, 0, 0)
-        Dim FromDate As DateTime = ToDate
-        Return Format(FromDate.AddSeconds(_UnixTimeStamp), "yyyyMMddHHmm")
+        Dim origin As New DateTime(1970, 1, 1, 0, 0, 0)
+        Return Format(origin.AddSeconds(_UnixTimeStamp), "yyyyMMddHHmm")
     End Function
     ''' <summary>
     ''' ToLocalTime treats the Unspecified result as UTC and shifts it to the machine's zone.
     ''' </summary>
     Public Shared Function TimestampToLocalDate(ByRef _UnixTimeStamp As ULong) As String
         ' rendu dans fuseau local
-        Dim ToDate As New DateTime(1970, 1, 1, 0, 0, 0)
-        Dim FromDate As DateTime = ToDate
-        Return Format(FromDate.AddSeconds(_UnixTimeStamp).ToLocalTime, "yyyyMMddHHmm")
+        Dim origin As New DateTime(1970, 1, 1, 0, 0, 0)
+        Return Format(origin.AddSeconds(_UnixTimeStamp).ToLocalTime, "yyyyMMddHHmm")
     End Function
     Public Shared Function calc_rad() As Boolean
         Dim Requete As String = ""
@@ -999,7 +991,6 @@ Public Class Db
             ' A nonzero station barometer is kept and yields the sea-level value if none was
             ' given. Otherwise the barometer is derived from sea-level pressure.
             If Not DataRecord.barometer = 0 Then
-                DataRecord.barometer = DataRecord.barometer
                 If DataRecord.sealevelpressure = 0 Then
                     DataRecord.sealevelpressure = Prel(DataRecord.barometer, Altitude)
                 End If
@@ -1007,7 +998,6 @@ Public Class Db
                 DataRecord.barometer = Barom(DataRecord.sealevelpressure, Altitude)
 
             End If
-            DataRecord.insideTemp = DataRecord.insideTemp
             ' A reading below -100 is treated as a missing sensor, and the previous record's
             ' temperatures are reused.
             If DataRecord.outsideTemp < -100 Then
@@ -1326,11 +1316,8 @@ Public Class Db
     ''' The epoch has Unspecified kind, so no time-zone shift is applied.
     ''' </summary>
     Private Shared Function TS2Datetime(ByVal TS As ULong) As DateTime
-        Dim retour As DateTime
-        Dim ToDate As New DateTime(1970, 1, 1, 0, 0, 0, 0)
-        Dim FromDate As DateTime = ToDate
-        retour = FromDate
-        Return retour.AddSeconds(TS)
+        Dim origin As New DateTime(1970, 1, 1, 0, 0, 0, 0)
+        Return origin.AddSeconds(TS)
 
     End Function
 End Class

@@ -15,28 +15,27 @@ Public Class ParamDB
     '
     '----------------------------------------------------------------------------------
     Private Function Valide_entree() As Boolean
-        Dim reponse As MsgBoxResult
         Valide_entree = False
 
         If host.Text = "" Then
-            reponse = MsgBox(trad_13, MsgBoxStyle.Critical, trad_err)
+            MsgBox(trad_13, MsgBoxStyle.Critical, trad_err)
         ElseIf Port.Text = "" Then
-            reponse = MsgBox(trad_14, MsgBoxStyle.Critical, trad_err)
+            MsgBox(trad_14, MsgBoxStyle.Critical, trad_err)
         ElseIf table.Text = "" Then
-            reponse = MsgBox(trad_15, MsgBoxStyle.Critical, trad_err)
+            MsgBox(trad_15, MsgBoxStyle.Critical, trad_err)
         ElseIf user.Text = "" Then
-            reponse = MsgBox(trad_16, MsgBoxStyle.Critical, trad_err)
+            MsgBox(trad_16, MsgBoxStyle.Critical, trad_err)
         Else
             Try
                 ' With no driver selected, SelectedItem is Nothing and ToString throws, which is
                 ' how a missing selection is detected.
                 Dim s As String = driver.SelectedItem.ToString()
             Catch ex As Exception
-                reponse = MsgBox(trad_17, MsgBoxStyle.Critical, trad_err)
+                MsgBox(trad_17, MsgBoxStyle.Critical, trad_err)
                 Exit Function
             End Try
             If database.Text = "" Then
-                reponse = MsgBox(trad_18, MsgBoxStyle.Critical, trad_err)
+                MsgBox(trad_18, MsgBoxStyle.Critical, trad_err)
             Else
                 DB.Db.I_host = host.Text
                 DB.Db.I_port = Port.Text
@@ -167,9 +166,8 @@ Public Class ParamDB
     End Function
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Dim reponse As MsgBoxResult
         If Test_Connection() Then
-            reponse = MsgBox("Connection ok", MsgBoxStyle.Information, "OK")
+            MsgBox("Connection ok", MsgBoxStyle.Information, "OK")
         End If
     End Sub
 

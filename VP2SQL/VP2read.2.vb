@@ -161,8 +161,6 @@ Public Class VP2read
         ''-------------------------------------
         Dim origin As DateTime = #1/1/1970#, br As DateTime
         br = origin.AddSeconds(UnixTimeStamp)
-        If dst Then
-        End If
 
         Return Format(br, "yyyyMMddHHmm") ''aaaaMMjj
         ''-------------------------------------
@@ -177,8 +175,6 @@ Public Class VP2read
         Dim origin As DateTime = #1/1/1970#, br As DateTime
         br = DateAdd("s", UnixTimeStamp, origin).ToLocalTime
         dst = br.IsDaylightSavingTime
-        If dst Then
-        End If
         ''---------
         Return Format(br, "yyyyMMddHHmm") ''aaaaMMjj
         ''-------------------------------------
@@ -217,28 +213,22 @@ Public Class VP2read
                 ' timestamp in Calculs.
                 TStampDayInit = BaseTimestamp(currentDate)
                 LastNomFich = LastDBAnnee & "-" & LastDBMois & ".wlk"
-            Else
-                Dim bb As Boolean = True
             End If
         Catch ex As Exception
 
         End Try
         ''=================================================
-        Dim templast As String = ""
         ''on récupère les noms de fichiers
         Dim di As New IO.DirectoryInfo(DB.Db.I_RepIni)
         Dim aryFi As IO.FileInfo() = di.GetFiles("*.wlk")
         Array.Sort(aryFi, Function(a, b) String.CompareOrdinal(a.Name, b.Name))
         Dim dd As Integer = aryFi.Length
-        Dim filesArray(dd) As String
         Dim daFi As IO.FileInfo
-        Dim dfi(dd) As Date
         Dim k As Integer = -1
         Dim str_files As String()
         str_files = Nothing
         For Each daFi In aryFi
             k += 1
-            filesArray(k) = daFi.Name
             ReDim Preserve str_files(k)
             str_files(k) = daFi.Name.ToString
         Next
@@ -319,7 +309,6 @@ Public Class VP2read
                     timer2.Close()
                 End If
             Catch ex As Exception
-                Dim ff As String = "ff"
             End Try
 
             Try
@@ -350,7 +339,7 @@ Public Class VP2read
         Try
             F_S = System.IO.File.Open(Module1.METEO_COPY, IO.FileMode.Open)
         Catch ex As Exception
-            Dim MM As MsgBoxResult = MsgBox(Module1.trad_21, MsgBoxStyle.Critical, Module1.trad_23)
+            MsgBox(Module1.trad_21, MsgBoxStyle.Critical, Module1.trad_23)
             formexe.Arret()
         End Try
         binreader = New System.IO.BinaryReader(F_S)
@@ -365,13 +354,11 @@ Public Class VP2read
             ReDim .dayIndex(32)
         End With
 
-        Dim A As String = ""
         ' Year and month come from the file name, not from the header.
         année = LastNomFich.Substring(0, 4)
         Dim Mois As Integer = LastNomFich.Substring(5, 2)
         For j As Integer = 0 To 15
             headerblock.idCode(j) = binreader.ReadChar()
-            A += headerblock.idCode(j)
         Next
         Dim origin As Date = New DateTime(1970, 1, 1, 0, 0, 0, DateTimeKind.Local)
         Dim ddd As DateTime = New DateTime(CInt(année), Mois, 1, 0, 0, 0, DateTimeKind.Local)
@@ -462,7 +449,6 @@ Public Class VP2read
                     Next
                 End If
             Catch ex As Exception
-                Dim ff As String = "ff"
             End Try
         End With
 
@@ -538,10 +524,8 @@ Public Class VP2read
         Dim pt As Byte
 
         Dim interval As Integer = 0
-        Dim PacketTime As Integer = CInt(headerblock.dayIndex(zz).TstampJour)
         Dim origin As DateTime = New DateTime(1970, 1, 1, 0, 0, 0, DateTimeKind.Utc)
         Dim packetTime2 As Integer
-        Dim windTime As Integer
 
         interval = 0
 
@@ -577,7 +561,6 @@ Public Class VP2read
                             '' time periods and compose a time_values array
                             '' just like the rechead array
                             interval = binreader.ReadByte
-                            PacketTime += (interval * 60)
                             ' 60 / interval gives records per hour: 5 minutes gives 12 and 30
                             ' gives 2. A result that rounds to 0 (an interval above 120 minutes)
                             ' is forced to 12.
@@ -588,23 +571,15 @@ Public Class VP2read
                             .iconFlags = binreader.ReadByte
                             .moreFlags = binreader.ReadByte
                             Dim packtime As Integer = binreader.ReadInt16   '' minutes * 60 (secondes)
-                            Dim refpacket As Integer = (index) * interval * 60
                             Dim refpacket2 As Integer = packtime * 60
-                            If refpacket2 <> refpacket Then
-                            End If
                             Try
                                 ' packtime counts minutes after the day's local midnight, so
                                 ' packtime 90 yields TstampJour + 5400, which is 01:30 that day.
                                 ' Calculs compares this timestamp with the last stored one.
                                 .packedTime = headerblock.dayIndex(zz).TstampJour + refpacket2
 
-                                Dim tzi As TimeZone = TimeZone.CurrentTimeZone
-
-
                                 Dim dtstrLocal As DateTime = origin.AddSeconds(.packedTime).ToUniversalTime
                                 Dim brV As DateTime = origin.AddSeconds(.packedTime).ToLocalTime
-                                Dim dtstrZl As DateTime = tzi.ToLocalTime(brV)
-                                windTime = packtime
                                 ' recdateTZ holds local clock time and recdate holds UTC clock
                                 ' time for the same instant.
                                 .recdateTZ = Format((brV.ToLocalTime), "yyyyMMddHHmm")
@@ -752,9 +727,6 @@ Public Class VP2read
                             ''On a le contenu des 15 capteurs
                             ''Piste, on peut détourner ces capteurs pour de nouvelles passerelles
                             ''---------------------------
-                            If index = 1 Then
-                                Dim yyy As Integer = 1
-                            End If
                             MaJ_textB()
                             Calculs(index, zz)
                         End If
@@ -817,7 +789,6 @@ Public Class VP2read
     Private Shared Function Calculs(ByVal zy As Integer, ByVal zz As Integer)
         ''''''--------------------
         yy = zy
-        If zy = 1 Then yy = 1
 
         For indexx As Integer = yy To zy
             If yy < 1 Then yy = 1
@@ -917,7 +888,6 @@ Public Class VP2read
             Lit_Header()
             formexe.MaJ_textF()
 
-            Dim A As Object = Nothing
             For i As Integer = 1 To 31
                 ' A day slot with recordsInDay 0 reads nothing from the stream.
                 If headerblock.dayIndex(i).recordsInDay <> 0 Then

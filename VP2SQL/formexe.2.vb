@@ -33,7 +33,7 @@ Public Class formexe
         Catch e As Exception
             ' With no INI, app_init is set and the controls keep their designer values.
             ' Formexe_Load then opens ParamDB one second later.
-            Dim rep As MsgBoxResult = MsgBox(trad_1, vbCritical, trad_19)
+            MsgBox(trad_1, vbCritical, trad_19)
             app_init = True
             Exit Sub
         End Try
@@ -98,9 +98,9 @@ Public Class formexe
         ' Loading starts only when a data folder and an altitude are set; otherwise a message is
         ' shown and nothing changes.
         If DB.Db.I_RepIni = "" Then
-            Dim rep As MsgBoxResult = MsgBox(trad_2, vbCritical, trad_err)
+            MsgBox(trad_2, vbCritical, trad_err)
         ElseIf Altitude.Text = "" Then
-            Dim rep As MsgBoxResult = MsgBox(trad_3, vbCritical, trad_err)
+            MsgBox(trad_3, vbCritical, trad_err)
         Else
             DB.Db.Altitude = CSng(Altitude.Text)
             ' Thresholds come from the spin boxes, not from the values Lit_Ini read. In WL mode
@@ -160,7 +160,7 @@ Public Class formexe
             Static enEchec As Boolean
             If enEchec Then Exit Sub
             enEchec = True
-            Dim rep As MsgBoxResult = MsgBox(trad_4 + vbCr + e.ToString, vbCritical, trad_err)
+            MsgBox(trad_4 + vbCr + e.ToString, vbCritical, trad_err)
             DB.Db.Log(trad_4 + vbCr + e.ToString)
             Quitte_prog()
             Exit Sub
@@ -226,10 +226,8 @@ Public Class formexe
     ''' </summary>
     Private Sub Formexe_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
 
-        Dim m As Boolean
         DB.Db.I_Out = False                                                         '16/04/2017
         ChargeTSSaving()                                                         'charge les TS sauvegardés
-        m = True                                                                 '16/04/2017 False ->  True
         pluie1 = True                                                            '10/05/2017
         drv = ""
         AutomatiqueToolStripMenuItem.CheckState = CheckState.Unchecked           ' pas de démarrage auto par défaut
@@ -282,7 +280,6 @@ Public Class formexe
             End If
 
         Catch ex As Exception
-            Dim t1 = "ff"
         End Try
     End Sub
 
@@ -526,8 +523,7 @@ Public Class formexe
     End Sub
 
     Private Sub VisualiseToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles VisualiseToolStripMenuItem.Click
-        Dim X As Int32
-        X = Shell("notepad.exe " & METEO_REPERT & "\DATA2SQL.LOG", AppWinStyle.MaximizedFocus)
+        Shell("notepad.exe " & METEO_REPERT & "\DATA2SQL.LOG", AppWinStyle.MaximizedFocus)
     End Sub
 
     Private Sub EffaceToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EffaceToolStripMenuItem.Click
@@ -576,7 +572,6 @@ Public Class formexe
                 set_lang()
             End If
         Catch ex As Exception
-            Dim t1 = "ff"
         End Try
     End Sub
     Private Sub AnglaisToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AnglaisToolStripMenuItem.Click
@@ -590,7 +585,6 @@ Public Class formexe
                 set_lang()
             End If
         Catch ex As Exception
-            Dim t1 = "ff"
         End Try
     End Sub
     Private Sub EspagnolToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EspagnolToolStripMenuItem.Click
@@ -604,7 +598,6 @@ Public Class formexe
                 set_lang()
             End If
         Catch ex As Exception
-            Dim t1 = "ff"
         End Try
     End Sub
     ''' <summary>
@@ -678,7 +671,6 @@ Public Class formexe
             Next
 
         Catch ex As Exception
-            Dim t1 = "ff"
         End Try
 
     End Sub
@@ -715,7 +707,6 @@ Public Class formexe
             Next
 
         Catch ex As Exception
-            Dim t1 = "ff"
         End Try
 
     End Sub
