@@ -196,7 +196,7 @@ Public Class Db
         Return (Replace(Math.Round(Valeur_A_Valider, 2), ",", "."))
     End Function
     Public Shared Function FormatDecimals(ByVal Valeur_A_Valider As Double, ByVal nbDec As Integer) As String
-        Return (Replace(Math.Round(Valeur_A_Valider, CShort(nbDec)), ",", "."))
+        Return (Replace(Math.Round(Valeur_A_Valider, nbDec), ",", "."))
     End Function
     ''' <summary>
     ''' Does the reverse of the Format helpers, turning a dot decimal back into a comma decimal.

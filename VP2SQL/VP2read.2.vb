@@ -203,7 +203,7 @@ Public Class VP2read
                 LastDBJour = DB.Db.LastDBRecdate.Substring(6, 2)
                 TStampDayInit = DB.Db.Dat2TsTZ(LastDBAnnee & LastDBMois & LastDBJour & "0000")
                 ''créer la date :
-                currentDate = New DateTime(CInt(LastDBAnnee), CInt(LastDBMois), CInt("01"), CInt("00"), CInt("00"), CInt("00"))
+                currentDate = New DateTime(CInt(LastDBAnnee), CInt(LastDBMois), 1, 0, 0, 0)
                 '' Obtain the time zone for the current locale.
                 localZone = TimeZone.CurrentTimeZone
                 currentOffset = localZone.GetUtcOffset(currentDate)
@@ -230,7 +230,7 @@ Public Class VP2read
         For Each daFi In aryFi
             k += 1
             ReDim Preserve str_files(k)
-            str_files(k) = daFi.Name.ToString
+            str_files(k) = daFi.Name
         Next
         aryFi = Nothing
         di = Nothing
@@ -257,7 +257,7 @@ Public Class VP2read
             ' Files for months before the last stored record's month are skipped. If the substring
             ' fails, s2 keeps "0" and no file is skipped.
             If s2 > s Then Continue For
-            LastNomFich = str_files(zz).ToString
+            LastNomFich = str_files(zz)
             DB.Db.Log(vbCrLf & Module1.trad_20 & LastNomFich & "    " & DB.Db.LastDBRecdate & " " & Now.TimeOfDay.ToString)
 
             DB.Db.I_fichier = DB.Db.I_RepIni & "\" & LastNomFich
@@ -293,7 +293,7 @@ Public Class VP2read
             LastDBAnnee = str_files(zz).Substring(0, 4)
             LastDBMois = str_files(zz).Substring(5, 2)
             ''créer la date :
-            currentDate = New DateTime(CInt(LastDBAnnee), CInt(LastDBMois), CInt("01"), CInt("00"), CInt("00"), CInt("00"))
+            currentDate = New DateTime(CInt(LastDBAnnee), CInt(LastDBMois), 1, 0, 0, 0)
             LastDBJour = "01"
             ' Each file is read from its first day; TStampDayInit is that month's first local
             ' midnight.
@@ -627,7 +627,7 @@ Public Class VP2read
                             '' * 10.0 deg F to deg C
                             .insideTemp = DB.Db.F2C(binreader.ReadInt16 / 10.0)
                             '' * 1000.0 inHg to hPa
-                            .sealevelpressure = DB.Db.Hg2hPa(CSng(binreader.ReadInt16))
+                            .sealevelpressure = DB.Db.Hg2hPa(binreader.ReadInt16)
                             ' Humidity is stored in tenths, so 655 gives 65.5. A negative reading
                             ' falls back to the last stored record, not to the previous record in
                             ' this file.
@@ -700,7 +700,7 @@ Public Class VP2read
                             Next
                             .forecast = binreader.ReadByte
                             Dim Output_ET As Single
-                            Output_ET = CSng(binreader.ReadByte)
+                            Output_ET = binreader.ReadByte
                             ' ET stays at its default when the byte is 0; a byte of 10 gives
                             ' 0.254.
                             If Output_ET > 0 Then
@@ -797,22 +797,22 @@ Public Class VP2read
                     If Not (DB.Db.LastDBTstamp < .packedTime) Then Return True
 
                     DB.Db.DataRecordLive = .packedTime
-                    .ch1temperature = DB.Db.F2C(CSng(.extraTemp(0)))
+                    .ch1temperature = DB.Db.F2C(.extraTemp(0))
                     .ch1humidity = .extraHum(0)
-                    .ch2temperature = DB.Db.F2C(CSng(.extraTemp(1)))
+                    .ch2temperature = DB.Db.F2C(.extraTemp(1))
                     .ch2humidity = .extraHum(1)
-                    .ch3temperature = DB.Db.F2C(CSng(.extraTemp(2)))
+                    .ch3temperature = DB.Db.F2C(.extraTemp(2))
                     .ch3humidity = .extraHum(2)
-                    .soil1temperature = DB.Db.F2C(CSng(.soilTemp(0)))
+                    .soil1temperature = DB.Db.F2C(.soilTemp(0))
                     .soil1moisture = .soilMoisture(0)
                     .leaf1Wetness = .leafWetness(0)
-                    .soil2temperature = DB.Db.F2C(CSng(.soilTemp(1)))
+                    .soil2temperature = DB.Db.F2C(.soilTemp(1))
                     .soil2moisture = .soilMoisture(1)
                     .leaf2Wetness = .leafWetness(1)
-                    .soil3temperature = DB.Db.F2C(CSng(.soilTemp(2)))
+                    .soil3temperature = DB.Db.F2C(.soilTemp(2))
                     .soil3moisture = .soilMoisture(2)
                     .leaf3Wetness = .leafWetness(2)
-                    .soil4temperature = DB.Db.F2C(CSng(.soilTemp(3)))
+                    .soil4temperature = DB.Db.F2C(.soilTemp(3))
                     .soil4moisture = .soilMoisture(3)
                     ''------------------
 
@@ -835,7 +835,7 @@ Public Class VP2read
                     Affiche_Data()
                     ' Storing also requires the record to be newer than TstampInit; both values
                     ' start from the last stored record.
-                    If DataRecord(zy).packedTime > CInt(DB.Db.TstampInit) Then
+                    If DataRecord(zy).packedTime > DB.Db.TstampInit Then
                         DB.Db.DataRecord = DataRecord(zy)
                         DB.Db.Calcul_standards()
                         DB.Db.Scharge_DB()
@@ -919,7 +919,7 @@ Public Class VP2read
     End Sub
     Private Shared Sub Affiche_Data()
         With DB.Db.Old_datarecord
-            formexe.ABaro.Text = DB.Db.FormatOneDecimal(.sealevelpressure).ToString
+            formexe.ABaro.Text = DB.Db.FormatOneDecimal(.sealevelpressure)
             formexe.AGust.Text = .hiWindSpeed.ToString
             formexe.AWind.Text = .windSpeed.ToString
             formexe.ADir.Text = .windDirection.ToString
@@ -937,7 +937,7 @@ Public Class VP2read
     End Sub
     Private Shared Sub MaJ_textB()
         formexe.VPLastDBTS.Text = DB.Db.LastDBTstamp.ToString
-        formexe.VPLastDBRecTZ.Text = DB.Db.TimestampToLocalDate(DB.Db.LastDBTstamp).ToString
+        formexe.VPLastDBRecTZ.Text = DB.Db.TimestampToLocalDate(DB.Db.LastDBTstamp)
         Application.DoEvents()
     End Sub
 

@@ -131,7 +131,7 @@ Public Class formexe
     End Sub
     Private Sub MaJ_textB()
         VPLastDBTS.Text = DB.Db.LastDBTstamp.ToString
-        VPLastDBRecTZ.Text = DB.Db.TimestampToLocalDate(DB.Db.LastDBTstamp).ToString              ' dernier enregisrement dans la base
+        VPLastDBRecTZ.Text = DB.Db.TimestampToLocalDate(DB.Db.LastDBTstamp)              ' dernier enregisrement dans la base
         Application.DoEvents()
     End Sub
 
@@ -308,7 +308,7 @@ Public Class formexe
     Private Sub SelRep_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles selRep.Click
         FolderBrowserDialog1.Description = trad_9
         If FolderBrowserDialog1.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            VPRepert.Text = FolderBrowserDialog1.SelectedPath.ToString
+            VPRepert.Text = FolderBrowserDialog1.SelectedPath
             DB.Db.I_RepIni = VPRepert.Text
         End If
     End Sub
@@ -442,7 +442,7 @@ Public Class formexe
         Catch ex As Exception
 
         End Try
-        appinfo = appinfo + "Path: " + Application.StartupPath.ToString + vbCrLf
+        appinfo = appinfo + "Path: " + Application.StartupPath + vbCrLf
         appinfo = appinfo + "Company: " + Application.CompanyName + vbCrLf
         appinfo = appinfo + "Product: " + Application.ProductName + vbCrLf
         MessageBox.Show(appinfo)
@@ -506,7 +506,7 @@ Public Class formexe
 
     Private Sub Affiche_Data()
         With DB.Db.Old_datarecord
-            ABaro.Text = DB.Db.FormatOneDecimal(.sealevelpressure).ToString              'Baro 
+            ABaro.Text = DB.Db.FormatOneDecimal(.sealevelpressure)              'Baro 
             AGust.Text = .hiWindSpeed.ToString                          ' wind gust 10Min
             AWind.Text = .windSpeed.ToString                            'wind speed 
             ADir.Text = .windDirection.ToString                         'Dir
