@@ -37,7 +37,7 @@ Public Class Db
     Public Shared I_Out As Boolean
     Public Shared RecdateTZInit As ULong
     Public Shared NoADSL As Boolean
-    Public Shared Event MySpecialEvent()
+    Public Shared Event RestartLoading()
     Private Structure NativeMessage
         Public hWnd As Integer
         Public MESSAGE As Integer
@@ -432,7 +432,7 @@ Public Class Db
         Dim dbloRequete As String
         Dim dropRequete As String
         Dim loRequetes As String
-        Dim DbloRequete_ As String
+        Dim dropMiniMaxi As String
 
         If _connection.State = ConnectionState.Closed Then
             Connexion_DB()
@@ -476,7 +476,7 @@ Public Class Db
         ' recreated, so any existing rows are lost. Drop errors are ignored because the tables may
         ' not exist.
         dropRequete = "drop table " & I_table & ";"
-        DbloRequete_ = "drop table MiniMaxi" & I_table & ";"
+        dropMiniMaxi = "drop table MiniMaxi" & I_table & ";"
         Try
 
 
@@ -493,7 +493,7 @@ Public Class Db
             End Try
 
             Try
-                cmd = New OdbcCommand(DbloRequete_, _connection)
+                cmd = New OdbcCommand(dropMiniMaxi, _connection)
                 cmd.ExecuteNonQuery()
             Catch ex As Exception
             End Try
@@ -518,7 +518,7 @@ Public Class Db
             result = MsgBox("La table existe mais est sans doute vide" & vbCr & "Voulez-vous la détruire ?", MsgBoxStyle.YesNo, "Erreur")
             If result = MsgBoxResult.No Then Return False
             dropRequete = "drop table " & I_table & ";"
-            DbloRequete_ = "drop table MiniMaxi" & I_table & ";"
+            dropMiniMaxi = "drop table MiniMaxi" & I_table & ";"
             Try
 
                 If I_drv.Substring(0, 2) = "My" Then
@@ -530,7 +530,7 @@ Public Class Db
                 cmd = New OdbcCommand(dropRequete, _connection)
                 cmd.ExecuteNonQuery()
                 Try
-                    cmd = New OdbcCommand(DbloRequete_, _connection)
+                    cmd = New OdbcCommand(dropMiniMaxi, _connection)
                     cmd.ExecuteNonQuery()
                 Catch ex3 As Exception
                 End Try
@@ -567,7 +567,7 @@ Public Class Db
     End Function
     Private Shared Function NouvelleTableMiniMaxi() As Boolean
         Dim dbloRequete As String
-        Dim DbloRequete_ As String
+        Dim dropMiniMaxi As String
         Dim loRequetes As String
         If _connection.State = ConnectionState.Closed Then
             Return False
@@ -592,9 +592,9 @@ Public Class Db
             cmd.ExecuteNonQuery()
             Return True
         Catch ex As Exception
-            DbloRequete_ = "drop table MiniMaxi" & I_table & ";"
+            dropMiniMaxi = "drop table MiniMaxi" & I_table & ";"
             Try
-                cmd = New OdbcCommand(DbloRequete_, _connection)
+                cmd = New OdbcCommand(dropMiniMaxi, _connection)
                 cmd.ExecuteNonQuery()
                 If I_drv.Substring(0, 2) = "My" Then
                     loRequetes = " USE " & I_db

@@ -525,7 +525,7 @@ Public Class VP2read
 
         Dim interval As Integer = 0
         Dim origin As DateTime = New DateTime(1970, 1, 1, 0, 0, 0, DateTimeKind.Utc)
-        Dim packetTime2 As Integer
+        Dim tempPacket As Integer
 
         interval = 0
 
@@ -578,50 +578,50 @@ Public Class VP2read
                                 ' Calculs compares this timestamp with the last stored one.
                                 .packedTime = headerblock.dayIndex(zz).TstampJour + refpacket2
 
-                                Dim dtstrLocal As DateTime = origin.AddSeconds(.packedTime).ToUniversalTime
-                                Dim brV As DateTime = origin.AddSeconds(.packedTime).ToLocalTime
+                                Dim utcTime As DateTime = origin.AddSeconds(.packedTime).ToUniversalTime
+                                Dim localTime As DateTime = origin.AddSeconds(.packedTime).ToLocalTime
                                 ' recdateTZ holds local clock time and recdate holds UTC clock
                                 ' time for the same instant.
-                                .recdateTZ = Format((brV.ToLocalTime), "yyyyMMddHHmm")
-                                .recdate = Format((dtstrLocal.ToUniversalTime), "yyyyMMddHHmm")
-                                .amj = Format(brV, "yyyyMMdd")
+                                .recdateTZ = Format((localTime.ToLocalTime), "yyyyMMddHHmm")
+                                .recdate = Format((utcTime.ToUniversalTime), "yyyyMMddHHmm")
+                                .amj = Format(localTime, "yyyyMMdd")
                             Catch ex As Exception
 
                             End Try
 
-                            packetTime2 = binreader.ReadInt16
+                            tempPacket = binreader.ReadInt16
                             'invalid value
-                            If packetTime2 < -100 Then
+                            If tempPacket < -100 Then
                                 If index > 1 Then
                                     .outsideTemp = DataRecord(index - 1).outsideTemp
                                 Else
                                     .outsideTemp = 0.0
                                 End If
                             Else
-                                .outsideTemp = DB.Db.F2C(packetTime2 / 10.0)
+                                .outsideTemp = DB.Db.F2C(tempPacket / 10.0)
                             End If
-                            packetTime2 = binreader.ReadInt16
+                            tempPacket = binreader.ReadInt16
                             '' * 10.0 deg F to deg C
-                            If packetTime2 < -100 Then
+                            If tempPacket < -100 Then
                                 If index > 1 Then
                                     .hiOutsideTemp = DataRecord(index - 1).hiOutsideTemp
                                 Else
                                     .hiOutsideTemp = 0.0
                                 End If
                             Else
-                                .hiOutsideTemp = DB.Db.F2C(packetTime2 / 10.0)
+                                .hiOutsideTemp = DB.Db.F2C(tempPacket / 10.0)
                             End If
 
-                            packetTime2 = binreader.ReadInt16
+                            tempPacket = binreader.ReadInt16
                             'invalid value
-                            If packetTime2 < -100 Then
+                            If tempPacket < -100 Then
                                 If index > 1 Then
                                     .lowOutsideTemp = DataRecord(index - 1).lowOutsideTemp
                                 Else
                                     .lowOutsideTemp = 0.0
                                 End If
                             Else
-                                .lowOutsideTemp = DB.Db.F2C(packetTime2 / 10.0)
+                                .lowOutsideTemp = DB.Db.F2C(tempPacket / 10.0)
                             End If
 
                             '' * 10.0 deg F to deg C

@@ -262,7 +262,7 @@ Public Class formexe
             StatusLed.Image = My.Resources.led_orange
             ' The handler is attached before the automatic Charge, so an event raised during the
             ' first load is handled.
-            AddHandler DB.Db.MySpecialEvent, AddressOf MySpecialEventHandler
+            AddHandler DB.Db.RestartLoading, AddressOf RestartLoadingHandler
             ' Automatic start needs a data folder as well as the auto flag.
             If I_auto And Not DB.Db.I_RepIni = "" Then
                 Charge()
@@ -738,7 +738,7 @@ Public Class formexe
     ''' Full restart: Arret closes the reader and stops Timer2, then Charge reloads and enables
     ''' Timer2 again.
     ''' </summary>
-    Private Sub MySpecialEventHandler()
+    Private Sub RestartLoadingHandler()
         Timer2.Enabled = True
         Timer2.Start()
         Running = IsRunning(False)
@@ -790,7 +790,7 @@ Public Class formexe
         Timer2.Enabled = False
         Timer2.Stop()
         ' With DB.Db.NoADSL set, polling stays stopped. Only Charge, directly or via
-        ' MySpecialEventHandler, enables Timer2 again.
+        ' RestartLoadingHandler, enables Timer2 again.
         If DB.Db.NoADSL Then Exit Sub
         If Running Then
             VP2read.Cherche_Fichier()                                           'recherche immediate

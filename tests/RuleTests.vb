@@ -1,4 +1,4 @@
-''' <summary>The rules the loading job rests on: the derived values, the archive reading, storing.</summary>
+''' <summary>The rules that loading rests on: the derived values, the archive reading, storing.</summary>
 Public Class RuleTests
     ''' <summary>A data table made by the program (Yes to its question), connection open.</summary>
     Private Shared Sub NewTable(table As String)

@@ -1,5 +1,5 @@
-''' <summary>One test a job, each through the program as a user starts and drives it.</summary>
-Public Class JobTests
+''' <summary>The program as a user starts and drives it: settings, the database dialog, loading, the tray, languages, the log.</summary>
+Public Class ProgramTests
     Private Shared Function Days(ParamArray spec As Integer()) As Dictionary(Of Integer, Archive.Rec())
         Dim d As New Dictionary(Of Integer, Archive.Rec())
         For i = 0 To spec.Length - 1 Step 2
