@@ -95,8 +95,8 @@ Public Class VP2read
         <VBFixedArray(15)> Public idCode() As Char
         Public totalRecords As Integer
         ''' <summary>
-        ''' VBFixedArray(32) and the ReDim in Lit_Header give 33 entries, so dayIndex(zz + 1) stays
-        ''' in range when zz is 31.
+        ''' VBFixedArray(32) and the ReDim in Lit_Header give 33 entries, so dayIndex(jour + 1) stays
+        ''' in range when jour is 31.
         ''' </summary>
         <VBFixedArray(32)> Public dayIndex() As _DAYINDEX
     End Structure
@@ -241,10 +241,10 @@ Public Class VP2read
         Dim s As String
         Dim s2 As String = "0"
 
-        For zz As Integer = 0 To k
+        For i As Integer = 0 To k
 
             ' File names must start with yyyy-MM; this builds yyyyMM.
-            s = str_files(zz).Substring(0, 4) & str_files(zz).Substring(5, 2)
+            s = str_files(i).Substring(0, 4) & str_files(i).Substring(5, 2)
 
             Try
                 s2 = DB.Db.RecdateTZInit.ToString.Substring(0, 6)
@@ -257,7 +257,7 @@ Public Class VP2read
             ' Files for months before the last stored record's month are skipped. If the substring
             ' fails, s2 keeps "0" and no file is skipped.
             If s2 > s Then Continue For
-            LastNomFich = str_files(zz)
+            LastNomFich = str_files(i)
             DB.Db.Log(vbCrLf & Module1.trad_20 & LastNomFich & "    " & DB.Db.LastDBRecdate & " " & Now.TimeOfDay.ToString)
 
             DB.Db.I_fichier = DB.Db.I_RepIni & "\" & LastNomFich
@@ -290,8 +290,8 @@ Public Class VP2read
                 My.Computer.FileSystem.DeleteFile(Module1.METEO_COPY)
                 My.Computer.FileSystem.CopyFile(DB.Db.I_fichier, Module1.METEO_COPY, True)
             End Try
-            LastDBAnnee = str_files(zz).Substring(0, 4)
-            LastDBMois = str_files(zz).Substring(5, 2)
+            LastDBAnnee = str_files(i).Substring(0, 4)
+            LastDBMois = str_files(i).Substring(5, 2)
             ''créer la date :
             currentDate = New DateTime(CInt(LastDBAnnee), CInt(LastDBMois), 1, 0, 0, 0)
             LastDBJour = "01"
@@ -393,7 +393,7 @@ Public Class VP2read
     ''' a day without valid summaries leaves zeros, and the interval records then copy those zeros
     ''' for THSW and THW.
     ''' </summary>
-    Private Shared Sub Lit_DailySummary1(ByVal zz As Integer)
+    Private Shared Sub Lit_DailySummary1(ByVal jour As Integer)
         Sum_Packtime = 0
         dailysummary1 = New _DAILYSUMMARY1
         ReDim dailysummary1.timeValues(28)
@@ -515,12 +515,12 @@ Public Class VP2read
 
 
     ''' <summary>
-    ''' Reads interval records 1 to nbDataRec - 2 of day zz, 88 bytes each, and passes each one to
+    ''' Reads interval records 1 to nbDataRec - 2 of day jour, 88 bytes each, and passes each one to
     ''' Calculs as soon as it is decoded. DataRecord is resized to the day's count for every day, so
     ''' values from an earlier day never serve as fallbacks. Index 0 stays empty, and fallbacks look
     ''' back only when index &gt; 1.
     ''' </summary>
-    Private Shared Sub Lit_DATARECORD(ByVal nbDataRec As Integer, ByVal zz As Integer)
+    Private Shared Sub Lit_DATARECORD(ByVal nbDataRec As Integer, ByVal jour As Integer)
         Dim pt As Byte
 
         Dim interval As Integer = 0
@@ -532,7 +532,7 @@ Public Class VP2read
         Try
             ReDim DataRecord(nbDataRec)
             For index As Integer = 1 To nbDataRec - 2
-                Debug.Print(headerblock.dayIndex(zz + 1).TstampJour.ToString)
+                Debug.Print(headerblock.dayIndex(jour + 1).TstampJour.ToString)
                 With DataRecord(index)
                     .vp2 = True
                     ReDim .leafTemp(3)
@@ -576,7 +576,7 @@ Public Class VP2read
                                 ' packtime counts minutes after the day's local midnight, so
                                 ' packtime 90 yields TstampJour + 5400, which is 01:30 that day.
                                 ' Calculs compares this timestamp with the last stored one.
-                                .packedTime = headerblock.dayIndex(zz).TstampJour + refpacket2
+                                .packedTime = headerblock.dayIndex(jour).TstampJour + refpacket2
 
                                 Dim utcTime As DateTime = origin.AddSeconds(.packedTime).ToUniversalTime
                                 Dim localTime As DateTime = origin.AddSeconds(.packedTime).ToLocalTime
@@ -728,7 +728,7 @@ Public Class VP2read
                             ''Piste, on peut détourner ces capteurs pour de nouvelles passerelles
                             ''---------------------------
                             MaJ_textB()
-                            Calculs(index, zz)
+                            Calculs(index, jour)
                         End If
                     Catch ex As Exception
 
@@ -781,18 +781,18 @@ Public Class VP2read
     End Function
 
     ''' <summary>
-    ''' yy is set to zy, so the loop runs for record zy only. A record that is not newer than
+    ''' yy is set to index, so the loop runs for record index only. A record that is not newer than
     ''' LastDBTstamp returns at once; this is how rereading a whole month avoids duplicates. After a
     ''' store, TstampInit and LastDBTstamp move to this record, so any later record with the same or
     ''' an earlier time is skipped.
     ''' </summary>
-    Private Shared Function Calculs(ByVal zy As Integer, ByVal zz As Integer)
+    Private Shared Function Calculs(ByVal index As Integer, ByVal jour As Integer)
         ''''''--------------------
-        yy = zy
+        yy = index
 
-        For indexx As Integer = yy To zy
+        For i As Integer = yy To index
             If yy < 1 Then yy = 1
-            With DataRecord(indexx)
+            With DataRecord(i)
                 Try
                     If Not (DB.Db.LastDBTstamp < .packedTime) Then Return True
 
@@ -835,8 +835,8 @@ Public Class VP2read
                     Affiche_Data()
                     ' Storing also requires the record to be newer than TstampInit; both values
                     ' start from the last stored record.
-                    If DataRecord(zy).packedTime > DB.Db.TstampInit Then
-                        DB.Db.DataRecord = DataRecord(zy)
+                    If DataRecord(index).packedTime > DB.Db.TstampInit Then
+                        DB.Db.DataRecord = DataRecord(index)
                         DB.Db.Calcul_standards()
                         DB.Db.Scharge_DB()
                         DB.Db.retry = True
@@ -854,7 +854,7 @@ Public Class VP2read
                 Catch ex As Exception
                     DB.Db.Log(DB.Db.LastDBTstamp & " " & .packedTime & " " & .recdateTZ.ToString & "  err" & vbCr & vbCr & ex.ToString)
                 End Try
-                yy = zy
+                yy = index
             End With
             If Not Running Then
                 Return False        ''on a atteint  la dernière data en base
