@@ -94,8 +94,6 @@ Public Class ParamDB
     ' Lecture de la base de données
     '---------------------------------------
     Public Sub Lit_DB()
-        Dim s As String
-
         Try
             FileOpen(1, METEO_DB, OpenMode.Input)
         Catch ex As Exception
@@ -107,7 +105,7 @@ Public Class ParamDB
         Try
             ' The first line holds the version written by Ecrit_DB and is read only to move past
             ' it; the read order must match the write order in Ecrit_DB.
-            s = LineInput(1)
+            LineInput(1)
             DB.Db.I_host = LineInput(1)
             DB.Db.I_port = LineInput(1)
             DB.Db.I_drv = LineInput(1)

@@ -222,7 +222,6 @@ Public Class VP2read
         Dim di As New IO.DirectoryInfo(DB.Db.I_RepIni)
         Dim aryFi As IO.FileInfo() = di.GetFiles("*.wlk")
         Array.Sort(aryFi, Function(a, b) String.CompareOrdinal(a.Name, b.Name))
-        Dim dd As Integer = aryFi.Length
         Dim daFi As IO.FileInfo
         Dim k As Integer = -1
         Dim str_files As String()
@@ -521,13 +520,11 @@ Public Class VP2read
     ''' back only when index &gt; 1.
     ''' </summary>
     Private Shared Sub Lit_DATARECORD(ByVal nbDataRec As Integer, ByVal jour As Integer)
-        Dim pt As Byte
 
         Dim interval As Integer = 0
         Dim origin As DateTime = New DateTime(1970, 1, 1, 0, 0, 0, DateTimeKind.Utc)
         Dim tempPacket As Integer
 
-        interval = 0
 
         Try
             ReDim DataRecord(nbDataRec)
@@ -544,8 +541,7 @@ Public Class VP2read
                     ReDim .extraTemp(6)
                     ReDim .extraHum(6)
                     Try
-                        pt = binreader.ReadByte
-                        .dataType = pt
+                        .dataType = binreader.ReadByte
                         If .dataType = 1 Then
                             '' Read the archiveInterval
                             '' archiveInterval is in minutes.
@@ -894,7 +890,7 @@ Public Class VP2read
                     If headerblock.dayIndex(i).TstampJour < TStampDayInit Then
 
                         ' The day's two summaries and its interval records, 88 bytes each.
-                        Dim daybin As Byte() = binreader.ReadBytes(headerblock.dayIndex(i).recordsInDay * 88)
+                        binreader.ReadBytes(headerblock.dayIndex(i).recordsInDay * 88)
                         DB.Db.Log("Nb rec" & i & " erreur  ts jour " & headerblock.dayIndex(i + 1).TstampJour & "init " & TStampDayInit & vbCr)
                     Else
                         Dim recordsInDay As UInt16 = headerblock.dayIndex(i).recordsInDay

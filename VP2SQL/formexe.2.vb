@@ -25,7 +25,6 @@ Public Class formexe
     ''' discarded. A new setting must go at the same position in both.
     ''' </summary>
     Private Sub Lit_Ini()
-        Dim s
         Try
             ' File number 1 is shared by Lit_Ini, Lit_DB and Sauve_ini; only one of them may have
             ' it open at a time.
@@ -38,7 +37,7 @@ Public Class formexe
             Exit Sub
         End Try
         Try
-            s = LineInput(1)
+            LineInput(1)
             DB.Db.I_RepIni = LineInput(1)
             I_auto = LineInput(1)
             DB.Db.Altitude = LineInput(1)
@@ -185,7 +184,6 @@ Public Class formexe
     ''' set_lang.
     ''' </summary>
     Public Sub Lit_DB()
-        Dim s As String
         Try
             FileOpen(1, METEO_DB, OpenMode.Input)
         Catch e As Exception
@@ -194,7 +192,7 @@ Public Class formexe
             Exit Sub
         End Try
         Try
-            s = LineInput(1)
+            LineInput(1)
             DB.Db.I_host = LineInput(1)
             DB.Db.I_port = LineInput(1)
             DB.Db.I_drv = LineInput(1)
@@ -564,8 +562,7 @@ Public Class formexe
     Private Sub FrançaisToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles FrançaisToolStripMenuItem.Click
         FrançaisToolStripMenuItem.Checked = True
         Try
-            Dim t As Boolean = FrançaisToolStripMenuItem.CheckState
-            If t Then
+            If FrançaisToolStripMenuItem.CheckState Then
                 I_lang = "fr"
                 AnglaisToolStripMenuItem.Checked = False
                 EspagnolToolStripMenuItem.Checked = False
@@ -577,8 +574,7 @@ Public Class formexe
     Private Sub AnglaisToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AnglaisToolStripMenuItem.Click
         AnglaisToolStripMenuItem.Checked = True
         Try
-            Dim t As Boolean = AnglaisToolStripMenuItem.CheckState
-            If t Then
+            If AnglaisToolStripMenuItem.CheckState Then
                 I_lang = "en"
                 FrançaisToolStripMenuItem.Checked = False
                 EspagnolToolStripMenuItem.Checked = False
@@ -590,8 +586,7 @@ Public Class formexe
     Private Sub EspagnolToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EspagnolToolStripMenuItem.Click
         EspagnolToolStripMenuItem.Checked = True
         Try
-            Dim t As Boolean = EspagnolToolStripMenuItem.CheckState
-            If t Then
+            If EspagnolToolStripMenuItem.CheckState Then
                 I_lang = "es"
                 AnglaisToolStripMenuItem.Checked = False
                 FrançaisToolStripMenuItem.Checked = False
