@@ -233,7 +233,7 @@ Public Class ParamDB
 
         Try
             ' Errors are ignored so End always runs.
-            Shell_NotifyIcon(2, IconeT) 'Suppression de l'icone de la systray
+            Shell_NotifyIcon(SUPPRIME, IconeT) 'Suppression de l'icone de la systray
             DB.db.DéConnexion_DB()
         Catch ex As Exception
 

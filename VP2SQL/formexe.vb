@@ -338,7 +338,7 @@ Partial Friend Class formexe
         Try
             ' Set before sauve_ini so the saved file records a normal stop.
             DB.db.I_Out = True
-            Shell_NotifyIcon(NIM_DELETE, IconeT)
+            Shell_NotifyIcon(SUPPRIME, IconeT)
             DB.db.DéConnexion_DB()
             sauve_ini()
 
