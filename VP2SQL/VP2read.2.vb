@@ -574,12 +574,12 @@ Public Class VP2read
                                 ' Calculs compares this timestamp with the last stored one.
                                 .packedTime = headerblock.dayIndex(jour).TstampJour + refpacket2
 
-                                Dim utcTime As DateTime = origin.AddSeconds(.packedTime).ToUniversalTime
+                                Dim utcTime As DateTime = origin.AddSeconds(.packedTime)
                                 Dim localTime As DateTime = origin.AddSeconds(.packedTime).ToLocalTime
                                 ' recdateTZ holds local clock time and recdate holds UTC clock
                                 ' time for the same instant.
-                                .recdateTZ = Format((localTime.ToLocalTime), "yyyyMMddHHmm")
-                                .recdate = Format((utcTime.ToUniversalTime), "yyyyMMddHHmm")
+                                .recdateTZ = Format(localTime, "yyyyMMddHHmm")
+                                .recdate = Format(utcTime, "yyyyMMddHHmm")
                                 .amj = Format(localTime, "yyyyMMdd")
                             Catch ex As Exception
 
